@@ -1,0 +1,10 @@
+namespace ProScript_Shortcuts.My {
+    [System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Never)]
+    [System.CodeDom.Compiler.GeneratedCodeAttribute("MyTemplate", "8.0.0.0")]
+    internal class MyApplication : Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase {
+        
+        public MyApplication() : 
+                base() {
+        }
+    }
+}
