@@ -18,7 +18,7 @@ Friend Class clsActiveScriptSite
     Private Sub Class_Initialize_VB6()
         ' Create the script engine and query for the
         ' IActiveScriptParse interface
-        Dim c = Activator.CreateInstance(Type.GetTypeFromProgID("VBScript"))
+        Dim c = CreateObject("VBScript")
         IScript = c
         ' The site is set before InitNew, so the engine can call back into this class from
         ' then on.

@@ -51,7 +51,7 @@ Imports DorteTia.VB6Library
         Me.picIcon.Size = New System.Drawing.Size(36, 36)
         Me.picIcon.Location = New System.Drawing.Point(8, 8)
         Me.picIcon.AutoSize = True
-        Me.picIcon.BackColor = VBMigrationPartner_Support.FromOleColor6(12632256)
+        Me.picIcon.BackColor = VisualBasic6_Support.FromOleColor6(12632256)
         Me.picIcon.Picture = CType(resources.GetObject("picIcon.Picture"), System.Drawing.Image)
         Me.picIcon.ScaleHeight = 480.0!
         Me.picIcon.ScaleMode = DorteTia.VB6Library.VBRUN.ScaleModeConstants.vbUser

@@ -81,7 +81,7 @@ Partial Friend Class frmRegister
 	End Sub
 	Protected Overrides Sub Form_Initialize_VB6()
 		' Runs before the controls are shown, so comctl32 is loaded for them.
-		InitCommonControls() ' init common controlss
+		Application.EnableVisualStyles() ' init common controlss
 	End Sub
 
 	Private Sub cmdCancel_Click() Handles cmdCancel.Click

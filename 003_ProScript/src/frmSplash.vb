@@ -179,7 +179,7 @@ Partial Friend Class frmSplash
             If Trim(LastDate) = "" Then
                 ' The first-run welcome appears only when the IDT key is blank or all spaces. The
                 ' date is kept as a whole-day serial number of today.
-                LastDate = Str6(CInt(VBMigrationPartner_Support.DateToDouble6(Today))) ' get date of first run of program
+                LastDate = Str6(CInt(VisualBasic6_Support.DateToDouble6(Today))) ' get date of first run of program
                 UniMsg(LoadString(504) & " " & _
                        LoadString(505) & vbCrLf & vbCrLf & _
                        LoadString(506) & " " & _

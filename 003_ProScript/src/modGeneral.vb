@@ -494,4 +494,29 @@ L0:
         w.WriteLine("  :{0}", logMessage)
     End Sub
 
+    ''' <summary>
+    ''' Shows a message through the library's MsgBox6 and gives the button chosen.
+    ''' </summary>
+    Public Function UniMsg(ByVal sPrompt As String, Optional ByVal iButtons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal sTitle As String = "", Optional ByVal sHelpFile As String = "", Optional ByVal lContext As Integer = 0) As MsgBoxResult
+        Return MsgBox6(sPrompt, iButtons, sTitle)
+    End Function
+    ''' <summary>
+    ''' The [Description] section of SAP Logon's saplogon.ini, each entry "key=value" followed by a
+    ''' null character; "" when the file is not there.
+    ''' </summary>
+    Public Function GetSAPSystems() As String
+        Dim sPath As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "SAP", "Common", "saplogon.ini")
+        Dim sResult As String = ""
+        Dim bInSection As Boolean = False
+        If Not IO.File.Exists(sPath) Then Return ""
+        For Each sLine As String In IO.File.ReadAllLines(sPath)
+            If sLine.Trim.StartsWith("[") Then
+                bInSection = String.Equals(sLine.Trim, "[Description]", StringComparison.OrdinalIgnoreCase)
+            ElseIf bInSection AndAlso sLine.Contains("=") Then
+                sResult = sResult & sLine.Trim & vbNullChar
+            End If
+        Next
+        Return sResult
+    End Function
+
 End Module
