@@ -217,7 +217,7 @@ H2:
 
     '================================================================ SAPCONTROL
 
-    Private Sub SapApplication_CreateSession(ByVal Session As SAPFEWSELib.GuiSession)
+    Private Sub SapApplication_CreateSession(ByVal Session As SAPFEWSELib.GuiSession) Handles SapApplication.CreateSession
 
         On Error Resume Next
 
@@ -230,11 +230,11 @@ H2:
 
     End Sub
 
-    Private Sub SapApplication_DestroySession(ByVal Session As SAPFEWSELib.GuiSession)
+    Private Sub SapApplication_DestroySession(ByVal Session As SAPFEWSELib.GuiSession) Handles SapApplication.DestroySession
 
     End Sub
 
-    Private Sub SapApplication_Error(ByVal ErrorId As Integer, ByVal Desc1 As String, ByVal Desc2 As String, ByVal Desc3 As String, ByVal Desc4 As String)
+    Private Sub SapApplication_Error(ByVal ErrorId As Integer, ByVal Desc1 As String, ByVal Desc2 As String, ByVal Desc3 As String, ByVal Desc4 As String) Handles SapApplication.Error
         UniMsg(LoadString(539) & " " & ErrorId & Chr(13) & Desc1 & Chr(13) & Desc2 & Chr(13) & Desc3 & Chr(13) & Desc4, , cProduct)
 
     End Sub

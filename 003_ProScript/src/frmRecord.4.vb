@@ -7,7 +7,7 @@ Partial Friend Class frmRecord
     Inherits DorteTia.VB6Library.VB6Form
 
 
-    Private Sub SapSession_Change(ByVal Session As SAPFEWSELib.GuiSession, ByVal Control As SAPFEWSELib.GuiComponent, ByVal CommandArray As Object)
+    Private Sub SapSession_Change(ByVal Session As SAPFEWSELib.GuiSession, ByVal Control As SAPFEWSELib.GuiComponent, ByVal CommandArray As Object) Handles SapSession.Change
         my_debug("SapSession_Change started")
         DoEvents6()
         my_debug("SapSession_Change CP1")
@@ -166,7 +166,7 @@ Partial Friend Class frmRecord
         GetCallPrefix = s
     End Function
 
-    Private Sub SapSession_Destroy(ByVal Session As SAPFEWSELib.GuiSession)
+    Private Sub SapSession_Destroy(ByVal Session As SAPFEWSELib.GuiSession) Handles SapSession.Destroy
 
         Dim sMsg As String = ""
         Dim iMBStyle As MessageBoxButtons = MessageBoxButtons.YesNo
@@ -216,7 +216,7 @@ altDestroy:
 
     End Sub
 
-    Private Sub SapSession_EndRequest(ByVal Session As SAPFEWSELib.GuiSession)
+    Private Sub SapSession_EndRequest(ByVal Session As SAPFEWSELib.GuiSession) Handles SapSession.EndRequest
 
         Dim sMoreScreens As String = ""
         Dim sErrMsg As String = ""
@@ -228,13 +228,13 @@ altDestroy:
 
     End Sub
 
-    Private Sub SapSession_Error(ByVal Session As SAPFEWSELib.GuiSession, ByVal ErrorId As Integer, ByVal Desc1 As String, ByVal Desc2 As String, ByVal Desc3 As String, ByVal Desc4 As String)
+    Private Sub SapSession_Error(ByVal Session As SAPFEWSELib.GuiSession, ByVal ErrorId As Integer, ByVal Desc1 As String, ByVal Desc2 As String, ByVal Desc3 As String, ByVal Desc4 As String) Handles SapSession.Error
         If ErrorId = 622 Then
             Script_AddLine("' Wrapper missing for control " & Desc1)
         End If
     End Sub
 
-    Private Sub SapSession_StartRequest(ByVal Session As SAPFEWSELib.GuiSession)
+    Private Sub SapSession_StartRequest(ByVal Session As SAPFEWSELib.GuiSession) Handles SapSession.StartRequest
 
         my_debug("SapSession_StartRequest started")
         If bRecord = True Then

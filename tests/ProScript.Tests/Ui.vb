@@ -4,25 +4,32 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs every test body on one long-lived UI thread, as Excel runs the add-in, and answers the
-''' message boxes the product shows, keeping their texts.
+''' Runs every test body on one long-lived UI thread, as Excel runs the add-in, answers the message
+''' boxes the product shows (keeping their texts), and plays the user's next steps while the
+''' product waits in one of its loops.
 ''' </summary>
 Public Module Ui
 
     Private ReadOnly Work As New BlockingCollection(Of Action)
     Private UiThread As Thread
-    Private WithEvents Answerer As System.Windows.Forms.Timer
+    Private WithEvents Ticker As System.Windows.Forms.Timer
 
     ''' <summary>Texts of the message boxes answered so far.</summary>
     Public ReadOnly Messages As New List(Of String)
-    ''' <summary>Buttons to press, in order; OK (or the first button) when empty.</summary>
+    ''' <summary>Buttons to press, in order; OK (the first button) when empty.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>What the user does next, one step a tick, each once its screen is there.</summary>
+    Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
+
+    Public Sub Later(ByVal action As Action, Optional ByVal ready As Func(Of Boolean) = Nothing)
+        Steps.Enqueue(New KeyValuePair(Of Func(Of Boolean), Action)(If(ready, Function() True), action))
+    End Sub
 
     Public Sub Run(ByVal body As Action)
         If UiThread Is Nothing Then
             UiThread = New Thread(Sub()
-                                      Answerer = New System.Windows.Forms.Timer With {.Interval = 50}
-                                      Answerer.Start()
+                                      Ticker = New System.Windows.Forms.Timer With {.Interval = 50}
+                                      Ticker.Start()
                                       For Each a In Work.GetConsumingEnumerable()
                                           a()
                                       Next
@@ -34,11 +41,17 @@ Public Module Ui
         Dim failure As Exception = Nothing
         Using done As New ManualResetEventSlim()
             Work.Add(Sub()
+                         Messages.Clear()
+                         Answers.Clear()
+                         Steps.Clear()
                          Try
                              body()
                          Catch ex As Exception
                              failure = ex
                          Finally
+                             For Each f In Application.OpenForms.Cast(Of Form).ToList()
+                                 f.Close()
+                             Next
                              done.Set()
                          End Try
                      End Sub)
@@ -47,38 +60,43 @@ Public Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    ''' <summary>Lets the message loop run for a while.</summary>
+    ''' <summary>Lets the message loop run until the steps are done and for ms more.</summary>
     Public Sub Pump(Optional ByVal ms As Integer = 200)
         Dim stopAt = Date.Now.AddMilliseconds(ms)
         Do
             Application.DoEvents()
             Thread.Sleep(10)
+            If Steps.Count > 0 Then stopAt = Date.Now.AddMilliseconds(ms)
         Loop While Date.Now < stopAt
     End Sub
 
-    Private Sub Answerer_Tick(sender As Object, e As EventArgs) Handles Answerer.Tick
+    Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType().Name = "MessageBoxForm" Then
-                Dim text = String.Join(" ", From c In AllControls(f) Where TypeOf c IsNot Button Select c.Text)
                 Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                If field IsNot Nothing Then text = CStr(field.GetValue(f))
-                Messages.Add(text)
+                Messages.Add(If(field IsNot Nothing, CStr(field.GetValue(f)), f.Text))
                 f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
                 f.Close()
+                Return
             End If
         Next
+        If Steps.Count > 0 AndAlso Steps.Peek().Key.Invoke() Then Steps.Dequeue().Value.Invoke()
     End Sub
 
-    Public Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
+    ''' <summary>Raises a control's event as the user's action does, e.g. "Click" or "DropDown".</summary>
+    Public Sub Raise(ByVal ctl As Control, ByVal eventName As String)
+        ctl.GetType().GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(ctl, {EventArgs.Empty})
+    End Sub
 
     Public Function OpenForm(ByVal typeName As String) As Form
         Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName)
     End Function
 
+    ''' <summary>A form's control or field; WithEvents fields are properties.</summary>
     Public Function Field(ByVal owner As Object, ByVal name As String) As Object
-        Return owner.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase).GetValue(owner)
+        Const flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim p = owner.GetType().GetProperty(name, flags)
+        Return If(p IsNot Nothing, p.GetValue(owner), owner.GetType().GetField(name, flags).GetValue(owner))
     End Function
 
 End Module

@@ -1,0 +1,43 @@
+Imports ExcelHost
+Imports AddinExpress.MSO
+
+''' <summary>
+''' A user's desk: own settings folder with SAP Logon's list of two systems, a workbook, and the
+''' add-in started in it as ExcelHost starts it.
+''' </summary>
+Public Class Desk
+    Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ps-" & Guid.NewGuid().ToString("N"))
+    Public ReadOnly Book As String
+    Public Addin As ADXAddinModule
+
+    Public Sub New(Optional ByVal book As String = Nothing)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "SAP", "Common"))
+        IO.File.WriteAllText(IO.Path.Combine(Folder, "SAP", "Common", "saplogon.ini"), "[Description]" & vbLf & "Item1=DEV Development" & vbLf & "Item2=QAS Quality" & vbLf)
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
+        Me.Book = If(book, IO.Path.Combine(Folder, "book.xlsx"))
+    End Sub
+
+    Public Function Start() As Desk
+        Addin = Host.Start(Book)
+        Return Me
+    End Function
+
+    Public Sub Click(ByVal caption As String)
+        Host.Click(Host.Buttons(Addin).First(Function(b) b.Caption = caption AndAlso TypeOf b Is ADXRibbonButton))
+    End Sub
+
+    Public ReadOnly Property Excel As Object
+        Get
+            Return Addin.HostApplication
+        End Get
+    End Property
+
+    Public Function Sheet(ByVal name As String) As Object
+        Return Excel.ActiveWorkbook.Worksheets(name)
+    End Function
+
+    Public Sub WriteIni(ByVal ParamArray lines() As String)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "NorteVan", "ProScript"))
+        IO.File.WriteAllLines(IO.Path.Combine(Folder, "NorteVan", "ProScript", "ProScript.ini"), lines)
+    End Sub
+End Class
