@@ -74,7 +74,8 @@ Public Class RecordTests
                     Assert.Equal("!* SESSION_MANAGER|VA01|", Row(data, 1, 3))
                     Assert.Equal("SAP System|Sold-To Party|PO Number|Material Number|Order Quantity|Status|Actual|Expected", Row(data, 2, 8))
                     Assert.Equal("DEV Development|4711|PO-1|M-01|5", Row(data, 3, 5))
-                    Assert.Matches("^Standard Order \d+ has been saved \(sold-to party 4711, PO PO-1, 1 items\)\|ZPS010\|ZPS010$", Row(data, 3, 8).Substring(29))
+                    Assert.Matches("^Standard Order \d+ has been saved \(sold-to party 4711, PO PO-1, 1 items\)$", data.Cell(3, 6).GetString())
+                    Assert.Equal("ZPS010|ZPS010", Row(data, 3, 8).Split("|"c)(6) & "|" & data.Cell(3, 8).GetString())
                     Assert.True(data.Column(3).OutlineLevel > 0)
                     For Each name In {"ProScript SCRIPT", "ProScript USAGE"}
                         Assert.Equal(XLWorksheetVisibility.VeryHidden, wb.Worksheet(name).Visibility)
