@@ -7,7 +7,7 @@ dotnet build ProScript.slnx -nologo -v q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do
-  out=$(xvfb-run -a mono "$runner" "$dll" -noshadow 2>&1) || true
+  out=$(timeout 1200 xvfb-run -a mono "$runner" "$dll" -noshadow 2>&1) || true
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+" | tail -1)
   [ -n "$line" ] || { echo "no result from $dll"; failed=$((failed + 1)); continue; }

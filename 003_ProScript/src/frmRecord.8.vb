@@ -236,6 +236,8 @@ End Sub
 ''' </summary>
 Public Sub ShowForm()
     On Error GoTo ErrorHandler
+    ' As in VB6, the first use of the form loads it.
+    Load6(Me)
     Me.Caption = LoadString(101)
     Me.Height = 2520
     cmdRun.Enabled = False

@@ -21,6 +21,8 @@ Public Module Ui
     ''' <summary>What the user does next, one step a tick, each once its screen is there.</summary>
     Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
 
+    Private StepFailure As Exception
+
     Public Sub Later(ByVal action As Action, Optional ByVal ready As Func(Of Boolean) = Nothing)
         Steps.Enqueue(New KeyValuePair(Of Func(Of Boolean), Action)(If(ready, Function() True), action))
     End Sub
@@ -42,6 +44,7 @@ Public Module Ui
         Using done As New ManualResetEventSlim()
             Work.Add(Sub()
                          Messages.Clear()
+                         StepFailure = Nothing
                          Answers.Clear()
                          Steps.Clear()
                          Try
@@ -57,6 +60,7 @@ Public Module Ui
                      End Sub)
             done.Wait()
         End Using
+        failure = If(StepFailure, failure)
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
@@ -80,7 +84,12 @@ Public Module Ui
                 Return
             End If
         Next
-        If Steps.Count > 0 AndAlso Steps.Peek().Key.Invoke() Then Steps.Dequeue().Value.Invoke()
+        Try
+            If Steps.Count > 0 AndAlso Steps.Peek().Key.Invoke() Then Steps.Dequeue().Value.Invoke()
+        Catch ex As Exception
+            StepFailure = If(StepFailure, ex)
+            Steps.Clear()
+        End Try
     End Sub
 
     ''' <summary>Raises a control's event as the user's action does, e.g. "Click" or "DropDown".</summary>
