@@ -14,6 +14,8 @@ Public Class Desk
         IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "SAP", "Common"))
         IO.File.WriteAllText(IO.Path.Combine(Folder, "SAP", "Common", "saplogon.ini"), "[Description]" & vbLf & "Item1=DEV Development" & vbLf & "Item2=QAS Quality" & vbLf)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "Desktop"))
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", IO.Path.Combine(Folder, "Desktop"))
         Me.Book = If(book, IO.Path.Combine(Folder, "book.xlsx"))
     End Sub
 

@@ -7,7 +7,11 @@ Public Class RecordTests
     End Function
 
     Public Shared Function SapField(ByVal name As String) As Control
-        Dim win = Control.FromHandle(New IntPtr(CInt(SapSession().ActiveWindow.Handle)))
+        Return SapField(SapSession(), name)
+    End Function
+
+    Public Shared Function SapField(ByVal session As Object, ByVal name As String) As Control
+        Dim win = Control.FromHandle(New IntPtr(CInt(session.ActiveWindow.Handle)))
         Return win.Controls.Find(name, True)(0)
     End Function
 
@@ -82,6 +86,80 @@ Public Class RecordTests
                         Assert.True(wb.Worksheet(name).IsProtected)
                     Next
                 End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ManualGrabWritesTheStatusLine()
+        Run(Sub()
+                Dim desk = New Desk().Start()
+                RecordOrder(desk, autoGrab:=False)
+                Dim script = desk.Sheet("ProScript SCRIPT")
+                Assert.Equal("Status", script.Cells(9, 1).Value)
+                Assert.Equal("ZPS010", script.Cells(9, 20).Value)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordingOverAScriptAsksAndNoKeepsIt()
+        Run(Sub()
+                Dim desk = New Desk().Start()
+                RecordOrder(desk)
+                Dim rec = OpenRecorder(desk, "Record")
+                Dim sys = CType(Field(rec, "cmbSys"), ComboBox)
+                Raise(sys, "DropDown")
+                CObj(sys).ListIndex = 1
+                Answers.Enqueue(DialogResult.No)
+                Raise(CType(Field(rec, "picRec"), Control), "Click")
+                Pump()
+                Assert.Contains(Messages, Function(m) m.Contains("already holds a script"))
+                Assert.Equal("DO_LOGON = &1", desk.Sheet("ProScript SCRIPT").Cells(1, 1).Value)
+                Assert.Equal("DEV Development", desk.Sheet("ProScript DATA").Cells(3, 1).Value)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordWithNothingChosenSays610()
+        Run(Sub()
+                Dim desk = New Desk().Start()
+                Dim rec = OpenRecorder(desk, "Record")
+                Raise(CType(Field(rec, "picRec"), Control), "Click")
+                Pump()
+                Assert.Contains(Messages, Function(m) m.StartsWith(CStr(GetType(ProScript.AddinProScript).Assembly.GetType("ProScript.modGeneral").GetMethod("LoadString").Invoke(Nothing, {CShort(610)}))))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RecordAndPlayInAnOpenSession()
+        Run(Sub()
+                Dim desk = New Desk().Start()
+                CreateObject("SAPGUI").GetScriptingEngine.OpenConnection("QAS Quality", True)
+                Dim rec = OpenRecorder(desk, "Record")
+                Dim sess = CType(Field(rec, "cmbSess"), ComboBox)
+                Raise(sess, "DropDown")
+                CObj(sess).ListIndex = sess.Items.Cast(Of Object).ToList().FindLastIndex(Function(i) CStr(i).StartsWith("QAS"))
+                Dim session = CreateObject("SAPGUI").GetScriptingEngine.FindById(CObj(Field(rec, "gSessArray"))(CObj(sess).ListIndex + 1))
+                Later(Sub()
+                          SapField(session, "ctxtKUNNR").Text = "4711"
+                          SapField(session, "txtBSTKD").Text = "PO-7"
+                          Dim grid = CType(SapField(session, "shell"), DataGridView)
+                          grid.Rows(0).Cells("MATNR").Value = "M-07"
+                          grid.Rows(0).Cells("MENGE").Value = "2"
+                          CType(SapField(session, "btn[0]"), Button).PerformClick()
+                      End Sub, Function() session.Record)
+                Later(Sub() Raise(CType(Field(rec, "picStop"), Control), "Click"))
+                Raise(CType(Field(rec, "picRec"), Control), "Click")
+                Pump()
+                Assert.StartsWith("session.findById(""wnd[0]/usr/ctxtKUNNR"").text = &1", CStr(desk.Sheet("ProScript SCRIPT").Cells(1, 1).Value))
+                desk.Sheet("ProScript DATA").Cells(4, 2).Value = "PO-8"
+                rec = OpenRecorder(desk, "Play")
+                sess = CType(Field(rec, "cmbSess"), ComboBox)
+                Raise(sess, "DropDown")
+                CObj(sess).ListIndex = sess.Items.Cast(Of Object).ToList().FindLastIndex(Function(i) CStr(i).StartsWith("QAS"))
+                Raise(CType(Field(rec, "picPlay"), Control), "Click")
+                Pump()
+                Assert.Equal("ZPS010", desk.Sheet("ProScript DATA").Cells(3, 6).Value)
+                Assert.Equal("ZPS001", desk.Sheet("ProScript DATA").Cells(4, 6).Value)
             End Sub)
     End Sub
 
