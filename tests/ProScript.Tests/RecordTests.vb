@@ -2,8 +2,12 @@ Imports ClosedXML.Excel
 
 Public Class RecordTests
 
+    ''' <summary>The SAP session being recorded.</summary>
     Public Shared Function SapSession() As Object
-        Return CreateObject("SAPGUI").GetScriptingEngine.Children(0).Children(0)
+        For Each con In CreateObject("SAPGUI").GetScriptingEngine.Children
+            If con.Children(0).Record Then Return con.Children(0)
+        Next
+        Return Nothing
     End Function
 
     Public Shared Function SapField(ByVal name As String) As Control
@@ -47,7 +51,7 @@ Public Class RecordTests
         Later(Sub()
                   SapField("okcd").Text = "/nVA01"
                   PressEnter()
-              End Sub, Function() SapSession().Record)
+              End Sub, Function() SapSession() IsNot Nothing)
         Later(Sub() TypeOrder("4711", "PO-1", "M-01", "5"))
         If Not autoGrab Then Later(Sub() Raise(CType(Field(rec, "picGrab"), Control), "Click"))
         Later(Sub() Raise(CType(Field(rec, "picStop"), Control), "Click"))

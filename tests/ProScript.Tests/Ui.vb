@@ -18,13 +18,37 @@ Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>Buttons to press, in order; OK (the first button) when empty.</summary>
     Public ReadOnly Answers As New Queue(Of DialogResult)
-    ''' <summary>What the user does next, one step a tick, each once its screen is there.</summary>
-    Private ReadOnly Steps As New Queue(Of KeyValuePair(Of Func(Of Boolean), Action))
-
+    ''' <summary>What the user does next, in order, each once its screen is there.</summary>
+    Private ReadOnly Steps As New Queue(Of Object)
     Private StepFailure As Exception
+    Private Running As Integer
 
+    ''' <summary>
+    ''' Queues a user step. Each step polls on its own timer and runs only when no other step is
+    ''' running, but for steps queued inside a running one (to answer a dialog it opened).
+    ''' </summary>
     Public Sub Later(ByVal action As Action, Optional ByVal ready As Func(Of Boolean) = Nothing)
-        Steps.Enqueue(New KeyValuePair(Of Func(Of Boolean), Action)(If(ready, Function() True), action))
+        Dim token As New Object
+        Dim depth = Running
+        Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
+        Steps.Enqueue(token)
+        AddHandler poll.Tick, Sub()
+                                  If Not Steps.Contains(token) Then poll.Dispose()
+                                  If Steps.Count = 0 OrElse Steps.Peek() IsNot token OrElse Running <> depth Then Return
+                                  If ready IsNot Nothing AndAlso Not ready() Then Return
+                                  poll.Dispose()
+                                  Steps.Dequeue()
+                                  Running += 1
+                                  Try
+                                      action()
+                                  Catch ex As Exception
+                                      StepFailure = If(StepFailure, ex)
+                                      Steps.Clear()
+                                  Finally
+                                      Running -= 1
+                                  End Try
+                              End Sub
+        poll.Start()
     End Sub
 
     Public Sub Run(ByVal body As Action)
@@ -52,7 +76,8 @@ Public Module Ui
                          Catch ex As Exception
                              failure = ex
                          Finally
-                             For Each f In Application.OpenForms.Cast(Of Form).ToList()
+                             ' The add-in's forms first, so that closing SAP windows reaches no recorder.
+                             For Each f In Application.OpenForms.Cast(Of Form).OrderBy(Function(x) Not x.GetType().Name.StartsWith("frm")).ToList()
                                  f.Close()
                              Next
                              done.Set()
@@ -84,12 +109,6 @@ Public Module Ui
                 Return
             End If
         Next
-        Try
-            If Steps.Count > 0 AndAlso Steps.Peek().Key.Invoke() Then Steps.Dequeue().Value.Invoke()
-        Catch ex As Exception
-            StepFailure = If(StepFailure, ex)
-            Steps.Clear()
-        End Try
     End Sub
 
     ''' <summary>Raises a control's event as the user's action does, e.g. "Click" or "DropDown".</summary>
