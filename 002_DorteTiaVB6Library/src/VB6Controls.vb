@@ -224,6 +224,16 @@ Public Class VB6ComboBox
         If SelectedIndex >= 0 Then RaiseEvent Click(Me, e)
     End Sub
 
+    ''' <summary>
+    ''' In VB6 the items a DropDown handler adds are in the list it opens; here an empty list
+    ''' opens before the handler runs, so it is opened again once it has items.
+    ''' </summary>
+    Protected Overrides Sub OnDropDown(e As EventArgs)
+        Dim wasEmpty As Boolean = Items.Count = 0
+        MyBase.OnDropDown(e)
+        If wasEmpty AndAlso Items.Count > 0 AndAlso IsHandleCreated Then BeginInvoke(Sub() DroppedDown = True)
+    End Sub
+
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         MyBase.OnTextChanged(e)
         If SelectedIndex < 0 OrElse Text <> GetItemText(SelectedItem) Then RaiseEvent Change(Me, e)
@@ -306,6 +316,15 @@ Public Class VB6PictureBox
 
     Public Sub New()
         MyBase.BorderStyle = NetBorder(m_Border, m_Appearance)
+    End Sub
+
+    ''' <summary>
+    ''' The mouse is let go before Click runs, as in VB6, so a Click handler that keeps working
+    ''' (pumping messages) does not take every later click of the user.
+    ''' </summary>
+    Protected Overrides Sub OnClick(e As EventArgs)
+        Capture = False
+        MyBase.OnClick(e)
     End Sub
 
     Public Property Picture As Image
