@@ -233,7 +233,7 @@ Namespace Telerik.WinControls.UI
     ''' <summary>
     ''' A combo box on a data source: the list shows DisplayMember, SelectedValue gives ValueMember.
     ''' EditorControl is a grid on the same rows and position (it shares the combo's binding context).
-    ''' DropDownClosed is raised after the choice made in the list is selected.
+    ''' DropDownClosed is raised after the choice made in the list is selected and shown as the text.
     ''' </summary>
     Public Class RadMultiColumnComboBox
         Inherits ComboBox
@@ -265,6 +265,8 @@ Namespace Telerik.WinControls.UI
 
         Protected Overrides Sub OnDropDownClosed(ByVal e As EventArgs)
             MyBase.OnDropDownClosed(e)
+            ' The chosen row shows in the text box, also when it was the row selected before.
+            If SelectedIndex >= 0 Then Text = GetItemText(SelectedItem)
             If IsHandleCreated Then
                 BeginInvoke(New MethodInvoker(Sub() RaiseEvent DropDownClosed(Me, New RadPopupClosedEventArgs)))
             Else

@@ -40,19 +40,21 @@ Public Class RecordTests
         Return OpenForm("frmRecord")
     End Function
 
-    ''' <summary>Record from the ribbon on system DEV: transaction VA01, one order, auto grab, stop.</summary>
-    Public Shared Sub RecordOrder(ByVal desk As Desk, Optional ByVal autoGrab As Boolean = True)
+    ''' <summary>Record from the ribbon on system DEV: transaction VA01, the orders, auto grab, stop.</summary>
+    Public Shared Sub RecordOrder(ByVal desk As Desk, Optional ByVal autoGrab As Boolean = True, Optional ByVal orders As Integer = 1)
         Dim rec = OpenRecorder(desk, "Record")
         Dim sys = CType(Field(rec, "cmbSys"), ComboBox)
-        Raise(sys, "DropDown")
+        Choose(sys, Function(i) i = "DEV Development")
         Assert.Equal({"DEV Development", "QAS Quality"}, sys.Items.Cast(Of Object).Select(Function(i) CStr(i)))
-        CObj(sys).ListIndex = 0
         CObj(Field(rec, "chkAutoGrab")).Value = If(autoGrab, 1, 0)
         Later(Sub()
                   SapField("okcd").Text = "/nVA01"
                   PressEnter()
               End Sub, Function() SapSession() IsNot Nothing)
-        Later(Sub() TypeOrder("4711", "PO-1", "M-01", "5"))
+        For n = 1 To orders
+            Dim k = n
+            Later(Sub() TypeOrder("4711", "PO-" & k, "M-0" & k, CStr(4 + k)))
+        Next
         If Not autoGrab Then Later(Sub() Raise(CType(Field(rec, "picGrab"), Control), "Click"))
         Later(Sub() Raise(CType(Field(rec, "picStop"), Control), "Click"))
         Raise(CType(Field(rec, "picRec"), Control), "Click")
@@ -111,8 +113,7 @@ Public Class RecordTests
                 RecordOrder(desk)
                 Dim rec = OpenRecorder(desk, "Record")
                 Dim sys = CType(Field(rec, "cmbSys"), ComboBox)
-                Raise(sys, "DropDown")
-                CObj(sys).ListIndex = 1
+                Choose(sys, Function(i) i = "QAS Quality")
                 Answers.Enqueue(DialogResult.No)
                 Raise(CType(Field(rec, "picRec"), Control), "Click")
                 Pump()
@@ -140,8 +141,7 @@ Public Class RecordTests
                 CreateObject("SAPGUI").GetScriptingEngine.OpenConnection("QAS Quality", True)
                 Dim rec = OpenRecorder(desk, "Record")
                 Dim sess = CType(Field(rec, "cmbSess"), ComboBox)
-                Raise(sess, "DropDown")
-                CObj(sess).ListIndex = sess.Items.Cast(Of Object).ToList().FindLastIndex(Function(i) CStr(i).StartsWith("QAS"))
+                Choose(sess, Function(i) i.StartsWith("QAS"))
                 Dim session = CreateObject("SAPGUI").GetScriptingEngine.FindById(CObj(Field(rec, "gSessArray"))(CObj(sess).ListIndex + 1))
                 Later(Sub()
                           SapField(session, "ctxtKUNNR").Text = "4711"
@@ -158,8 +158,7 @@ Public Class RecordTests
                 desk.Sheet("ProScript DATA").Cells(4, 2).Value = "PO-8"
                 rec = OpenRecorder(desk, "Play")
                 sess = CType(Field(rec, "cmbSess"), ComboBox)
-                Raise(sess, "DropDown")
-                CObj(sess).ListIndex = sess.Items.Cast(Of Object).ToList().FindLastIndex(Function(i) CStr(i).StartsWith("QAS"))
+                Choose(sess, Function(i) i.StartsWith("QAS"))
                 Raise(CType(Field(rec, "picPlay"), Control), "Click")
                 Pump()
                 Assert.Equal("ZPS010", desk.Sheet("ProScript DATA").Cells(3, 6).Value)

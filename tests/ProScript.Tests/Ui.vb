@@ -116,6 +116,14 @@ Public Module Ui
         ctl.GetType().GetMethod("On" & eventName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>Opens a combo box's list as the user does, picks the last item that fits and closes it.</summary>
+    Public Sub Choose(ByVal combo As ComboBox, ByVal pick As Func(Of String, Boolean))
+        combo.DroppedDown = True
+        Pump(100)
+        combo.SelectedIndex = combo.Items.Cast(Of Object).ToList().FindLastIndex(Function(i) pick(CStr(i)))
+        combo.DroppedDown = False
+    End Sub
+
     Public Function OpenForm(ByVal typeName As String) As Form
         Return Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = typeName)
     End Function
