@@ -80,7 +80,7 @@ Partial Friend Class frmRegister
 		End If
 	End Sub
 	Protected Overrides Sub Form_Initialize_VB6()
-		' Runs before the controls are shown, so comctl32 is loaded for them.
+		' Runs before the controls are shown, so they are drawn with the visual styles of the system.
 		Application.EnableVisualStyles() ' init common controlss
 	End Sub
 

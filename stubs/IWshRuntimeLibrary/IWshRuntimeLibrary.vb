@@ -40,7 +40,6 @@ Namespace IWshRuntimeLibrary
     End Class
 
     Public Interface IWshShortcut
-        ReadOnly Property FullName() As String
         Property TargetPath() As String
         Property Arguments() As String
         Property WorkingDirectory() As String
@@ -58,12 +57,6 @@ Namespace IWshRuntimeLibrary
         Friend Sub New(ByVal pathLink As String)
             m_FullName = pathLink
         End Sub
-
-        Public ReadOnly Property FullName() As String Implements IWshShortcut.FullName
-            Get
-                Return m_FullName
-            End Get
-        End Property
 
         Public Property TargetPath() As String = "" Implements IWshShortcut.TargetPath
         Public Property Arguments() As String = "" Implements IWshShortcut.Arguments

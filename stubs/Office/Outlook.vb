@@ -10,8 +10,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Enum OlMailRecipientType
         olTo = 1
-        olCC = 2
-        olBCC = 3
     End Enum
 
     <System.Runtime.InteropServices.ProgId("Outlook.Application")>
@@ -43,13 +41,11 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Property Subject As String = ""
         Public Property Body As String = ""
 
-        ''' <summary>Shows the draft (to, cc, bcc, subject and body) in a window of its own; the user sends nothing from it.</summary>
+        ''' <summary>Shows the draft (to, subject and body) in a window of its own; the user sends nothing from it.</summary>
         Public Sub Display(Optional Modal As Object = Nothing)
-            Dim line = Function(t As OlMailRecipientType) String.Join("; ", Recipients.Where(Function(r) r.Type = t).Select(Function(r) r.Address))
             Dim f As New Form With {.Text = Subject & " - Message", .Width = 520, .Height = 360}
             f.Controls.Add(New TextBox With {.Multiline = True, .ReadOnly = True, .Dock = DockStyle.Fill, .ScrollBars = ScrollBars.Vertical,
-                .Text = "To: " & line(OlMailRecipientType.olTo) & vbCrLf & "Cc: " & line(OlMailRecipientType.olCC) & vbCrLf &
-                        "Bcc: " & line(OlMailRecipientType.olBCC) & vbCrLf & "Subject: " & Subject & vbCrLf & vbCrLf & Body})
+                .Text = "To: " & String.Join("; ", Recipients.Select(Function(r) r.Address)) & vbCrLf & "Subject: " & Subject & vbCrLf & vbCrLf & Body})
             If Modal IsNot Nothing AndAlso CBool(Modal) Then f.ShowDialog() Else f.Show()
         End Sub
     End Class

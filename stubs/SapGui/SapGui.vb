@@ -104,12 +104,6 @@ Namespace SAPFEWSELib
             End Get
         End Property
 
-        Public ReadOnly Property Changeable As Boolean
-            Get
-                Return mChangeable
-            End Get
-        End Property
-
         Public Overridable Property Text As String
             Get
                 Return If(Ctl Is Nothing, "", Ctl.Text)
@@ -281,18 +275,12 @@ Namespace SAPFEWSELib
     End Class
 
     ''' <summary>
-    ''' The status bar wnd[0]/sbar: the message of the last round trip with its type, id, number and
-    ''' parameters.
+    ''' The status bar wnd[0]/sbar: the message of the last round trip with its id, number and
+    ''' parameters; its type colours the text.
     ''' </summary>
     Public Class GuiStatusbar
         Inherits GuiVComponent
-        Private mMsgType As String = "", mMsgId As String = "", mMsgNo As String = "", Pars As String() = {}
-
-        Public ReadOnly Property MessageType As String
-            Get
-                Return mMsgType
-            End Get
-        End Property
+        Private mMsgId As String = "", mMsgNo As String = "", Pars As String() = {}
 
         Public ReadOnly Property MessageId As String
             Get
@@ -314,7 +302,7 @@ Namespace SAPFEWSELib
         ''' Shows a message; &amp;1, &amp;2 ... in the text are the parameters. All empty clears the bar.
         ''' </summary>
         Friend Sub Show(ByVal typ As String, ByVal id As String, ByVal no As String, ByVal text As String, ByVal ParamArray p As Object())
-            mMsgType = typ : mMsgId = id : mMsgNo = no
+            mMsgId = id : mMsgNo = no
             Pars = p.Select(Function(o) CStr(o)).ToArray()
             For i = Pars.Length To 1 Step -1
                 text = text.Replace("&" & i, Pars(i - 1))

@@ -36,17 +36,8 @@ Namespace VBScript
             {"vbCr", vbCr}, {"vbLf", vbLf}, {"vbCrLf", vbCrLf}, {"vbTab", vbTab}}
 
         Private ReadOnly Vars As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-        Private ReadOnly MemberHosts As New List(Of Object)
         Private Toks As List(Of Token)
         Private Pos As Integer
-
-        ''' <summary>
-        ''' Makes obj visible by name; with addMembers its members can also be used unqualified.
-        ''' </summary>
-        Public Sub AddObject(name As String, obj As Object, addMembers As Boolean)
-            Vars(name) = obj
-            If addMembers Then MemberHosts.Add(obj)
-        End Sub
 
         Public Sub Execute(code As String)
             For Each line In code.Split(ControlChars.Cr, ControlChars.Lf)
@@ -245,13 +236,6 @@ Namespace VBScript
             Return Nothing
         End Function
 
-        ''' <summary>
-        ''' The object whose unqualified member this is, for objects added with addMembers.
-        ''' </summary>
-        Private Function HostOf(name As String) As Object
-            Return MemberHosts.FirstOrDefault(Function(h) h.GetType().GetMember(name, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase).Length > 0)
-        End Function
-
         Private Function ObjectOf(r As Ref) As Object
             Dim v = GetValue(r)
             If v Is Nothing Then Fail("Object required: '" & If(r.Name, "") & "'")
@@ -272,8 +256,6 @@ Namespace VBScript
                 If r.Args Is Nothing Then Return v
                 If v Is Nothing Then Fail("Object required: '" & r.Name & "'")
                 Return NewLateBinding.LateIndexGet(v, args, Nothing)
-            ElseIf HostOf(r.Name) IsNot Nothing Then
-                Return NewLateBinding.LateGet(HostOf(r.Name), Nothing, r.Name, args, Nothing, Nothing, Nothing)
             ElseIf r.Args IsNot Nothing Then
                 Fail("Type mismatch: '" & r.Name & "'")
             End If
@@ -296,9 +278,8 @@ Namespace VBScript
         End Sub
 
         Private Sub CallRef(r As Ref)
-            Dim target = If(r.IsMember, r.Target, HostOf(r.Name))
-            If target Is Nothing OrElse r.Name Is Nothing Then Fail("Type mismatch: '" & If(r.Name, "") & "'")
-            NewLateBinding.LateCall(target, Nothing, r.Name, If(r.Args, {}), Nothing, Nothing, Nothing, True)
+            If Not r.IsMember OrElse r.Target Is Nothing OrElse r.Name Is Nothing Then Fail("Type mismatch: '" & If(r.Name, "") & "'")
+            NewLateBinding.LateCall(r.Target, Nothing, r.Name, If(r.Args, {}), Nothing, Nothing, Nothing, True)
         End Sub
 
     End Class

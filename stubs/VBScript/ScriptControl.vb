@@ -34,21 +34,6 @@ Namespace MSScriptControl
         Public Sub ExecuteStatement(Statement As String)
             Script.Execute(Statement)
         End Sub
-
-        Public Function Eval(Expression As String) As Object
-            Return Script.Eval(Expression)
-        End Function
-
-        Public Sub AddObject(Name As String, [Object] As Object, Optional AddMembers As Boolean = False)
-            Script.AddObject(Name, [Object], AddMembers)
-        End Sub
-
-        ''' <summary>
-        ''' Forgets every variable and added object.
-        ''' </summary>
-        Public Sub Reset()
-            Script = New VBScript.Interpreter
-        End Sub
     End Class
 
 End Namespace
