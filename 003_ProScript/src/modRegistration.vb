@@ -50,20 +50,20 @@ Module modRegistration
 
     ''' <summary>
     ''' Records the first day on first use and gives the days left of cTrialDays; expired once
-    ''' they are used up, or when the first day is unreadable or lies in the future.
+    ''' they are used up, or when the first day can't be stored, isn't a whole-day serial or lies in the future.
     ''' </summary>
     Public Function TrialExpired(ByRef iDaysLeft As Short) As Boolean
         Dim lToday As Integer = CInt(Today.ToOADate())
         Dim sFirst As String = ReadFromKey("IDT")
+        iDaysLeft = 0
         If Trim(sFirst) = "" Then
             sFirst = CStr(lToday)
-            WriteToIni("IDT", sFirst)
+            If Not WriteToIni("IDT", sFirst) Then Return True
         End If
-        iDaysLeft = 0
-        If Not IsNumeric(sFirst) Then Return True
-        Dim lUsed As Integer = lToday - CInt(sFirst)
-        iDaysLeft = CShort(Math.Max(-1, cTrialDays - lUsed))
-        Return lUsed < 0 OrElse iDaysLeft < 0
+        Dim lFirst As Integer
+        If Not Integer.TryParse(sFirst, lFirst) OrElse lFirst > lToday Then Return True
+        iDaysLeft = CShort(Math.Max(-1, cTrialDays - (lToday - CLng(lFirst))))
+        Return iDaysLeft < 0
     End Function
 
 End Module

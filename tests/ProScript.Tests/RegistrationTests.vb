@@ -26,15 +26,22 @@ Public Class RegistrationTests
             End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Expired: a first day 31 days ago, one that is no day serial, one far in the future, and one
+    ''' that can't be stored because a folder stands where the INI file goes.
+    ''' </summary>
     <Fact>
     Public Sub AnExpiredTrialLeavesOnlyRegisterAndCancel()
         Run(Sub()
-                Dim desk = New Desk()
-                desk.WriteIni("IDT=" & CInt(Today.AddDays(-31).ToOADate()))
-                Dim form = Splash(desk.Start())
-                Assert.StartsWith("Your ProScript trial has expired.", CStr(CObj(Field(form, "lblMessage")).Caption))
-                Assert.False(CType(Field(form, "cmdContinue"), Button).Visible)
-                Assert.True(CType(Field(form, "cmdRegister"), Button).Visible)
+                For Each idt In {CStr(CInt(Today.AddDays(-31).ToOADate())), "99999999999", CStr(CInt(Today.AddYears(100).ToOADate())), Nothing}
+                    Dim desk = New Desk()
+                    If idt Is Nothing Then IO.Directory.CreateDirectory(IO.Path.Combine(desk.Folder, "NorteVan", "ProScript", "ProScript.ini")) Else desk.WriteIni("IDT=" & idt)
+                    Dim form = Splash(desk.Start())
+                    Assert.StartsWith("Your ProScript trial has expired.", CStr(CObj(Field(form, "lblMessage")).Caption))
+                    Assert.False(CType(Field(form, "cmdContinue"), Button).Visible)
+                    Assert.True(CType(Field(form, "cmdRegister"), Button).Visible)
+                    CType(Field(form, "cmdCancel"), Button).PerformClick()
+                Next
             End Sub)
     End Sub
 
