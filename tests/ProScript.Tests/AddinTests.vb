@@ -48,12 +48,16 @@ Public Class AddinTests
     End Sub
 
     <Fact>
-    Public Sub ComRegistrationAddsAndRemovesTheOfficeKey()
-        Const Key = "Software\Microsoft\Office\Excel\Addins\ProScript.AutomationAddIn"
-        ProScript.AddinProScript.AddinRegister(GetType(ProScript.AddinProScript))
-        Assert.Equal("ProScriptAddIn", Registry.CurrentUser.OpenSubKey(Key).GetValue("FriendlyName"))
-        ProScript.AddinProScript.AddinUnregister(GetType(ProScript.AddinProScript))
-        Assert.Null(Registry.CurrentUser.OpenSubKey(Key))
+    Public Sub ComRegistrationDecidesWhatExcelLoads()
+        Run(Sub()
+                Dim dll = GetType(ProScript.AddinProScript).Assembly.Location
+                Dim desk = New Desk()
+                ExcelHost.Host.Main({"/register", dll})
+                Assert.Equal("ProScriptAddIn", Registry.CurrentUser.OpenSubKey(ExcelHost.Host.AddinsKey & "\ProScript.AutomationAddIn").GetValue("FriendlyName"))
+                Assert.IsType(Of ProScript.AddinProScript)(ExcelHost.Host.Start(desk.Book).Single())
+                ExcelHost.Host.Main({"/unregister", dll})
+                Assert.Empty(ExcelHost.Host.Start(desk.Book))
+            End Sub)
     End Sub
 
     <Fact>

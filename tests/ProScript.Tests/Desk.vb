@@ -3,7 +3,7 @@ Imports AddinExpress.MSO
 
 ''' <summary>
 ''' A user's desk: own settings folder with SAP Logon's list of two systems, a workbook, and the
-''' add-in started in it as ExcelHost starts it.
+''' registered add-in started in it as ExcelHost starts it.
 ''' </summary>
 Public Class Desk
     Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ps-" & Guid.NewGuid().ToString("N"))
@@ -19,8 +19,10 @@ Public Class Desk
         Me.Book = If(book, IO.Path.Combine(Folder, "book.xlsx"))
     End Sub
 
+    ''' <summary>Registers the add-in as its installer does, then starts ExcelHost on the book.</summary>
     Public Function Start() As Desk
-        Addin = Host.Start(Book)
+        Host.Main({"/register", GetType(ProScript.AddinProScript).Assembly.Location})
+        Addin = Host.Start(Book).Single()
         Return Me
     End Function
 
