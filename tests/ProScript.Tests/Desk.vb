@@ -40,8 +40,15 @@ Public Class Desk
         Return Excel.ActiveWorkbook.Worksheets(name)
     End Function
 
+    ''' <summary>The user's ProScript.ini under this desk's settings folder.</summary>
+    Public ReadOnly Property IniFile As String
+        Get
+            Return IO.Path.Combine(Folder, "NorteVan", "ProScript", "ProScript.ini")
+        End Get
+    End Property
+
     Public Sub WriteIni(ByVal ParamArray lines() As String)
-        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "NorteVan", "ProScript"))
-        IO.File.WriteAllLines(IO.Path.Combine(Folder, "NorteVan", "ProScript", "ProScript.ini"), lines)
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(IniFile))
+        IO.File.WriteAllLines(IniFile, lines)
     End Sub
 End Class

@@ -2,7 +2,7 @@
 Public Class RegistrationTests
 
     Private Shared Function Ini(ByVal desk As Desk, ByVal key As String) As String
-        Dim line = IO.File.ReadAllLines(IO.Path.Combine(desk.Folder, "NorteVan", "ProScript", "ProScript.ini")).FirstOrDefault(Function(l) l.StartsWith(key & "="))
+        Dim line = IO.File.ReadAllLines(desk.IniFile).FirstOrDefault(Function(l) l.StartsWith(key & "="))
         Return If(line Is Nothing, Nothing, line.Substring(key.Length + 1))
     End Function
 
@@ -35,7 +35,7 @@ Public Class RegistrationTests
         Run(Sub()
                 For Each idt In {CStr(CInt(Today.AddDays(-31).ToOADate())), "99999999999", CStr(CInt(Today.AddYears(100).ToOADate())), Nothing}
                     Dim desk = New Desk()
-                    If idt Is Nothing Then IO.Directory.CreateDirectory(IO.Path.Combine(desk.Folder, "NorteVan", "ProScript", "ProScript.ini")) Else desk.WriteIni("IDT=" & idt)
+                    If idt Is Nothing Then IO.Directory.CreateDirectory(desk.IniFile) Else desk.WriteIni("IDT=" & idt)
                     Dim form = Splash(desk.Start())
                     Assert.StartsWith("Your ProScript trial has expired.", CStr(CObj(Field(form, "lblMessage")).Caption))
                     Assert.False(CType(Field(form, "cmdContinue"), Button).Visible)
