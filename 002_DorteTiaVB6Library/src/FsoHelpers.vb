@@ -132,8 +132,9 @@ Friend Class FsoHelpers
             My.Computer.FileSystem.DeleteFile(filePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
         Else
             ' Without force, a read-only file raises error 70 ("Permission denied") before any
-            ' delete is tried.
-            If (My.Computer.FileSystem.GetFileInfo(filePath).Attributes And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
+            ' delete is tried. A missing file has no attributes and goes on to the delete, which
+            ' raises error 53 ("File not found").
+            If My.Computer.FileSystem.GetFileInfo(filePath).Exists AndAlso (My.Computer.FileSystem.GetFileInfo(filePath).Attributes And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
                 Err.Raise(70)
             Else
                 My.Computer.FileSystem.DeleteFile(filePath)

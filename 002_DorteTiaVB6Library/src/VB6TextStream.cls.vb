@@ -101,9 +101,11 @@ Public Class VB6TextStream
 
         Dim buffer(characters - 1) As Char
 
-        m_StreamReader.Read(buffer, 0, characters)
+        ' Near the end of the file fewer characters are left than asked for; only those are
+        ' returned.
+        Dim count As Integer = m_StreamReader.Read(buffer, 0, characters)
 
-        Dim result As String = New String(buffer)
+        Dim result As String = New String(buffer, 0, count)
         m_Buffer.Append(result)
 
         Return result
@@ -164,6 +166,9 @@ Public Class VB6TextStream
     Private Function IOMode2FileMode(mode As Scripting.IOMode, create As Boolean) As System.IO.FileMode
         If mode = Scripting.IOMode.ForAppending Then
             Return System.IO.FileMode.Append
+        ElseIf mode = Scripting.IOMode.ForWriting Then
+            ' Writing replaces what the file held, so an existing file is emptied first.
+            Return IIF(create, System.IO.FileMode.Create, System.IO.FileMode.Truncate)
         Else
             Return IIF(create, System.IO.FileMode.OpenOrCreate, System.IO.FileMode.Open)
         End If

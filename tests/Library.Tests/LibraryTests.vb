@@ -94,6 +94,13 @@ Public Class LibraryTests
             Assert.Equal("second line", ts.ReadAll())
             Assert.True(ts.AtEndOfStream)
         End Using
+        Using ts As VB6TextStream = fso.OpenTextFile(path)
+            Assert.Equal("first line" & Environment.NewLine & "second line", ts.Read(100))
+        End Using
+        Using ts As VB6TextStream = fso.OpenTextFile(path, Scripting.IOMode.ForWriting)
+            ts.Write("new")
+        End Using
+        Assert.Equal("new", File.ReadAllText(path))
         Dim errNumber As Integer = 0
         Try
             fso.CreateTextFile(path, False)
