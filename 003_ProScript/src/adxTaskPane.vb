@@ -16,7 +16,7 @@ Public Class adxTaskPane ' after ADXRes
         tabData.Clear()
         tabData.Columns.Clear()
         tabData.Columns.Add("Col", Type.GetType("System.String"))
-        tabData.Columns.Add("Row", Type.GetType("System.String"))
+        tabData.Columns.Add("Row", Type.GetType("System.Int32"))
         tabData.Columns.Add("Status", Type.GetType("System.String"))
         tabData.Columns.Add("Actual", Type.GetType("System.String"))
         tabData.Columns.Add("Expected", Type.GetType("System.String"))
@@ -38,7 +38,7 @@ Public Class adxTaskPane ' after ADXRes
 
         ptr = ""
 
-        On Error Resume Next
+        On Error GoTo L4
         cc = 1
         rr = HeadersRow()
         ptr = Trim(gWorkBook.Worksheets("ProScript DATA").Cells(rr, cc).Value)

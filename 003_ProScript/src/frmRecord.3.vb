@@ -92,6 +92,7 @@ H:
         Dim sMsgText As String = ""
         Dim oExcelApp As Microsoft.Office.Interop.Excel.Application
 
+        On Error GoTo -1
         On Error GoTo L
         my_debug("R4 run err: " & Err.Description)
 

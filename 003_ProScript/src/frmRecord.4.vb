@@ -40,7 +40,7 @@ Partial Friend Class frmRecord
                             Script_AddLine("set coll" & icoll & " = application.createGuiCollection")
                             For Each sValue In oColl
                                 my_debug("SapSession_Change CP5")
-                                Script_AddLine("coll" & icoll & ".add """ & CStr(sValue) & """")
+                                Script_AddLine("coll" & icoll & ".add """ & Replace(CStr(sValue), """", """""") & """")
                             Next sValue
                         End If
                     Next pi

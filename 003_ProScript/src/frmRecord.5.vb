@@ -317,8 +317,10 @@ Partial Friend Class frmRecord
                             ' Each "|¬" becomes a double quote. The text before "&" is the
                             ' statement and the number after it is the data column. For x.text
                             ' = |¬&3 the statement becomes x.text = "value", with value taken
-                            ' from column 3 of this row.
-                            cExtra = Replace(Strings.Left(cMsg, iChar - 1), "|¬", """") & """"
+                            ' from column 3 of this row. A recorded x.text = &3 has no "|¬"
+                            ' before the "&", so its opening quote is added here.
+                            cExtra = Replace(Strings.Left(cMsg, iChar - 1), "|¬", """")
+                            If Strings.Right(Strings.Left(cMsg, iChar - 1), 2) <> "|¬" Then cExtra = cExtra & """"
                             Dim SheetProScriptD3 As Object = gWorkBook.Worksheets("ProScript DATA")
                             ' The cell is read again after the substitution above, so the
                             ' statement uses the substituted value.
@@ -705,6 +707,9 @@ skip_to_next_script_line:
                 scr.RunCode(cMsg)
                 scr = Nothing
             End If
+        ElseIf Not (gNewScripting) Then
+            o_VBSC.Dispose()
+            o_VBSC = Nothing
         End If
         my_debug("QCRR re-do")
         ' The restart builds a new script engine and resets iMaxParam to 1, so the ByRef value

@@ -273,7 +273,9 @@ myError:
 			If SapGuiAuto Is Nothing Then
 				UniMsg(LoadString(547) & vbNewLine & LoadString(548), MsgBoxStyle.OkOnly, cProduct, "", 0)
 			Else
-				SapApplication = SapGuiAuto.GetScriptingEngine
+				gApplication = SapGuiAuto.GetScriptingEngine
+				InitialiseSAPNoEvents = Not gApplication Is Nothing
+				If InitialiseSAPNoEvents Then Exit Function
 			End If
 			
 		Else
@@ -473,6 +475,7 @@ myError:
 				' An empty selection gives ListIndex -1, which reads slot 0.
 				sString = gSessArray(cmbSess.ListIndex + 1)
 				
+				SapSession = Nothing
 				SapSession = SapApplication.FindById(sString)
 				On Error GoTo 0
 				If SapSession Is Nothing Then
@@ -493,6 +496,7 @@ myError:
 				On Error Resume Next
 				sString = gSessArray(cmbSess.ListIndex + 1)
 				
+				gSession = Nothing
 				gSession = gApplication.FindById(sString)
 				On Error GoTo 0
 				If gSession Is Nothing Then

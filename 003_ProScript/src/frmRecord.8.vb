@@ -57,7 +57,7 @@ Partial Class frmRecord
     iRow = 1
     ' Any failed read jumps to the handler, which returns the row reached so far; if this first
     ' read fails, the result is 1 rather than 2.
-    sVal = gWorkBook.Worksheets("ProScript DATA").Cells(iRow, 1).Value.ToString
+    sVal = gWorkBook.Worksheets("ProScript DATA").Cells(iRow, 1).Value
     my_debug("DSR 2: " & sVal)
     sVal = gWorkBook.Worksheets("ProScript DATA").Cells(iRow, 1).Value
     my_debug("DSR 3: " & sVal)
@@ -354,7 +354,7 @@ End Sub
 Private Sub cmdStop_Click() Handles cmdStop.Click
     stop_it()
 End Sub
-Private Sub GetRelativeMainWindow(ByVal oObj As Object, ByVal iX As Integer, ByVal iY As Integer)
+Private Sub GetRelativeMainWindow(ByVal oObj As Object, ByRef iX As Integer, ByRef iY As Integer)
     If (oObj.Parent.Type <> "GuiMainWindow") And (oObj.Parent.Type <> "GuiModalWindow") Then
         If oObj.Parent.Type = "GuiSession" Then
             iX = iX + oObj.Parent.ActiveWindow.Left

@@ -467,7 +467,7 @@ errorhandler:
 
 errorhandler:
         If StatusText = "" Then
-            StatusText = Trim(gWorkBook.Worksheets(cSheetData).Cells(gDataRow, lScriptRow).Value)
+            StatusText = Trim(gWorkBook.Worksheets(cSheetData).Cells(gDataRow, lCol).Value)
 
         End If
 

@@ -39,6 +39,9 @@ Public Class PlayTests
     Private Shared Sub PlaysAllRows(ByVal ini() As String)
         Run(Sub()
                 Dim desk = RecordedDesk(ini, {"!* a comment row"}, Good, Bad)
+                ' The sold-to line written with the quote placeholder before its column plays the same.
+                Dim script = desk.Sheet("ProScript SCRIPT")
+                script.Cells(4, 1).Value = Replace(CStr(script.Cells(4, 1).Value), "= &2", "= |¬&2")
                 Play(desk)
                 Dim data = desk.Sheet("ProScript DATA")
                 Assert.Equal("ZPS010", Cell(desk, 3, 7))

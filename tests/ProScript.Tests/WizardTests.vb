@@ -95,6 +95,22 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub AStatusColumnWithoutAScriptStatusRowShowsItsDataText()
+        Run(Sub()
+                Dim desk = New Desk().Start()
+                RecordOrder(desk)
+                Dim data = desk.Sheet("ProScript DATA")
+                data.Cells(2, 9).Value = "Status" : data.Cells(3, 9).Value = "typed status"
+                data.Cells(2, 10).Value = "Note" : data.Cells(3, 10).Value = "x"
+                InWizard(desk, Sub()
+                                   Pick("radOldDataField", 5)
+                                   Pick("radOldStatus", 1)
+                               End Sub)
+                Assert.EndsWith("),typed status", Lists(1))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RevealAllLeavesTheHelperSheetsShown()
         Run(Sub()
                 Dim desk = PlayTests.RecordedDesk({"REVEAL=ALL"})
