@@ -134,7 +134,8 @@ Friend Class FsoHelpers
             ' Without force, a read-only file raises error 70 ("Permission denied") before any
             ' delete is tried. A missing file has no attributes and goes on to the delete, which
             ' raises error 53 ("File not found").
-            If My.Computer.FileSystem.GetFileInfo(filePath).Exists AndAlso (My.Computer.FileSystem.GetFileInfo(filePath).Attributes And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
+            Dim info As System.IO.FileInfo = My.Computer.FileSystem.GetFileInfo(filePath)
+            If info.Exists AndAlso (info.Attributes And System.IO.FileAttributes.ReadOnly) = System.IO.FileAttributes.ReadOnly Then
                 Err.Raise(70)
             Else
                 My.Computer.FileSystem.DeleteFile(filePath)

@@ -318,9 +318,10 @@ Partial Friend Class frmRecord
                             ' statement and the number after it is the data column. For x.text
                             ' = |¬&3 the statement becomes x.text = "value", with value taken
                             ' from column 3 of this row. A recorded x.text = &3 has no "|¬"
-                            ' before the "&", so its opening quote is added here.
-                            cExtra = Replace(Strings.Left(cMsg, iChar - 1), "|¬", """")
-                            If Strings.Right(Strings.Left(cMsg, iChar - 1), 2) <> "|¬" Then cExtra = cExtra & """"
+                            ' before the "&", so the placeholder of its opening quote is added here.
+                            cExtra = Strings.Left(cMsg, iChar - 1)
+                            If Strings.Right(cExtra, 2) <> "|¬" Then cExtra = cExtra & "|¬"
+                            cExtra = Replace(cExtra, "|¬", """")
                             Dim SheetProScriptD3 As Object = gWorkBook.Worksheets("ProScript DATA")
                             ' The cell is read again after the substitution above, so the
                             ' statement uses the substituted value.
