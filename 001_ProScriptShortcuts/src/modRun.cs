@@ -58,33 +58,23 @@ namespace ProScript_Shortcuts
             // HelpFilePath again, so all three resolve against the same folder only if it returns
             // the same value each time.
             string cmdLine = HelpFilePath() + @"\ProScript Help.chm";
-            // This relative folder, company then product, is where each shortcut is placed; it is
-            // built from literals that match cShortCompany and cShortProd.
-            string startIn = @"\" + "NorteVan" + @"\" + "ProScript";
-            short num = 210;
-            Create_ShortCut(cmdLine, startIn, LoadString(ref num), "", "",
+            // This relative folder, company then product, is where each shortcut is placed.
+            string startIn = @"\" + cShortCompany + @"\" + cShortProd;
+            Create_ShortCut(cmdLine, startIn, LoadString(210), "", "",
                 IWshRuntimeLibrary.WshWindowStyle.WshNormalFocus, 0);
             cmdLine = HelpFilePath() + @"\ProScript User Guide.pdf";
-            startIn = @"\" + "NorteVan" + @"\" + "ProScript";
-            num = 209;
-            Create_ShortCut(cmdLine, startIn, LoadString(ref num), "", "",
+            Create_ShortCut(cmdLine, startIn, LoadString(209), "", "",
                 IWshRuntimeLibrary.WshWindowStyle.WshNormalFocus, 0);
             cmdLine = HelpFilePath() + @"\ProScript ReadMe.rtf";
-            startIn = @"\" + "NorteVan" + @"\" + "ProScript";
-            num = 211;
-            Create_ShortCut(cmdLine, startIn, LoadString(ref num), "", "",
+            Create_ShortCut(cmdLine, startIn, LoadString(211), "", "",
                 IWshRuntimeLibrary.WshWindowStyle.WshNormalFocus, 0);
         }
 
-        /// <summary>
-        /// The id is passed by ref, but it is only read here and never changed.
-        /// </summary>
-        public static string LoadString(ref short i)
+        public static string LoadString(short i)
         {
-            // The resource id is the caller's number plus 1000, the cLangOffset value, so 210
-            // reads resource 1210; checked makes an id past short.MaxValue throw instead of
-            // wrapping.
-            return VisualBasic6_Support.LoadResString6(checked((short)(i + 1000)));
+            // The resource id is the caller's number plus cLangOffset, so 210 reads resource
+            // 1210; checked makes an id past short.MaxValue throw instead of wrapping.
+            return VisualBasic6_Support.LoadResString6(checked((short)(i + cLangOffset)));
         }
     }
 }
