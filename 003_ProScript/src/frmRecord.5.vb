@@ -32,8 +32,8 @@ Partial Friend Class frmRecord
         Dim iRunCol As Short
         Dim iExtraCol As Short
         Dim iHeaderRow As Short
-        Dim closeBracket As Integer
         Dim openBracket As Integer
+        Dim closeBracket As Integer
         Dim obj As GuiVComponent
         Dim obj1 As GuiVComponent
 
@@ -79,19 +79,15 @@ Partial Friend Class frmRecord
         my_debug("QCRR A1")
         gWorkBook.Application.DisplayAlerts = False
         my_debug("QCRR A2")
-        Dim SheetProScript As Object = gWorkBook.Worksheets("ProScript DATA")
-
 
         ' Leading comment rows are skipped before the first row runs.
-        cMsg = Strings.Left(SheetProScript.Cells(iData, 1).Value, 2)
+        cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
 
         my_debug("QCRR A3")
         Do While cMsg = "!*"
             iData = iData + 1
             my_debug("QCRR B1")
-            Dim SheetProScript2 As Object = gWorkBook.Worksheets("ProScript DATA")
-
-            cMsg = Strings.Left(SheetProScript2.Cells(iData, 1).Value, 2)
+            cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
             my_debug("QCRR B2: " & cMsg)
         Loop
 
@@ -111,10 +107,8 @@ Partial Friend Class frmRecord
         ''''''''''''''''''''''''''''''''''''''''''''''
         '   Loop through all lines of test script
         ''''''''''''''''''''''''''''''''''''''''''''''
-        Dim bAlreadyReREcordRe As Boolean = False
-
         Dim cParStr As String = ""
-        Dim [cstr] As String = ""
+        Dim cDataValue As String = ""
         Dim cPostSub As String = ""
         Dim cstrCol As String = ""
         Dim cTemp1 As String = ""
@@ -128,10 +122,10 @@ Partial Friend Class frmRecord
         ' the run.
         Do While Trim(cCommand) <> "" And iData < lMessageUsage
             On Error GoTo problem_testing
-            Dim sjunk As String = gWorkBook.Worksheets("ProScript DATA").Cells(iHeaderRow, 1).Value
+            Dim sHeader As String = gWorkBook.Worksheets("ProScript DATA").Cells(iHeaderRow, 1).Value
             ' The header row is tested, not the data row, so a header starting with "!*" skips
             ' every data row.
-            If Strings.Left(sjunk, 2) = "!*" Then GoTo write_countA
+            If Strings.Left(sHeader, 2) = "!*" Then GoTo write_countA
             iRowCount = iRowCount + 1
             ' Failures are snapshotted here so ok_write_countA can tell whether this row added
             ' any.
@@ -173,9 +167,7 @@ Partial Friend Class frmRecord
             my_debug("QCRR 5")
 
             iStep = 1
-            Dim SheetProScriptS As Object = gWorkBook.Worksheets("ProScript SCRIPT")
-
-            cMsg = SheetProScriptS.Cells(iStep, 1).Value
+            cMsg = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 1).Value
             ' When the script does not start with a DO_LOGON assignment, the replay attaches
             ' to the current session with recording switched off.
             If (Strings.Left(Trim(cMsg), 10) = "DO_LOGON =") = False Then
@@ -192,9 +184,7 @@ Partial Friend Class frmRecord
                 iLoggedIn = True
             End If
 
-            Dim SheetProScriptS2 As Object = gWorkBook.Worksheets("ProScript SCRIPT")
-
-            cMsg = SheetProScriptS2.Cells(iStep, 1).Value
+            cMsg = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 1).Value
             Do While Trim(cMsg) <> ""
                 my_debug("QCRR 6 : " & cMsg)
                 ' The pause comes before any line that mentions okcd, and only when the spin
@@ -231,26 +221,22 @@ Partial Friend Class frmRecord
                 ElseIf Trim(cMsg) = cStatus Then
                     my_debug("QCRR 8")
                     cStatus_Int = gSession.FindById("wnd[0]/sbar").Text
-                    Dim SheetProScriptD As Object = gWorkBook.Worksheets("ProScript SCRIPT")
-
-                    cMessage = SheetProScriptD.Cells(iStep, 5S).Value
+                    cMessage = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 5).Value
                     If IsNumeric6(cMessage) Then
                         iStatus_col = CInt(cMessage)
-                        Dim SheetProScriptS7 As Object = gWorkBook.Worksheets("ProScript DATA")
+                        gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col).Value = cStatus_Int
+                        gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col + 1).Value = Trim(gSession.FindById("wnd[0]/sbar").MessageId) & Trim(gSession.FindById("wnd[0]/sbar").MessageNumber)
 
-                        SheetProScriptS7.Cells(iData, iStatus_col).Value = cStatus_Int
-                        SheetProScriptS7.Cells(iData, iStatus_col + 1).Value = Trim(gSession.FindById("wnd[0]/sbar").MessageId) & Trim(gSession.FindById("wnd[0]/sbar").MessageNumber)
+                        Dim cResult As String = Trim(gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col + 1).Value)
 
-                        Dim cResult As String = Trim(SheetProScriptS7.Cells(iData, iStatus_col + 1).Value)
-
-                        If cResult = Trim(SheetProScriptS7.Cells(iData, iStatus_col + 2).Value) Then
-                            SheetProScriptS7.Cells(iData, iStatus_col + 1).Font.Color = ColorConstants.vbGreen
+                        If cResult = Trim(gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col + 2).Value) Then
+                            gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col + 1).Font.Color = ColorConstants.vbGreen
                             iOkCount = iOkCount + 1
                         ElseIf chkStepBreak.Checked Then
                             Call UniMsg(LoadString(626) & vbCrLf & LoadString(625))
                             chkStep.Checked = True
                         Else
-                            SheetProScriptS7.Cells(iData, iStatus_col + 1).Font.Color = ColorConstants.vbRed
+                            gWorkBook.Worksheets("ProScript DATA").Cells(iData, iStatus_col + 1).Font.Color = ColorConstants.vbRed
                             iFailedCount = iFailedCount + 1
                             ' A mismatch ends this row's script lines, and the row is judged
                             ' failed at ok_write_countA.
@@ -260,11 +246,10 @@ Partial Friend Class frmRecord
                         ' the status column, where later parameter lines can pick them up.
                         For iPar = 0 To 7
                             cParStr = gSession.FindById("wnd[0]/sbar").MessageParameter(iPar)
-                            Dim SheetProScriptS8 As Object = gWorkBook.Worksheets("ProScript USAGE")
-                            SheetProScriptS8.Cells(iPar + 1, iStatus_col).Value = Trim(cParStr)
+                            gWorkBook.Worksheets("ProScript USAGE").Cells(iPar + 1, iStatus_col).Value = Trim(cParStr)
                         Next iPar
 
-                        cMessage = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 6S).Value
+                        cMessage = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 6).Value
                     Else
                         ' User-perceived coding error
                         UniMsg(LoadString(543) & vbCrLf & LoadString(544) & vbCrLf & LoadString(545))
@@ -280,12 +265,10 @@ Partial Friend Class frmRecord
                             iParval_col = CShort(cExtra)
                             iMaxParam = iParval_col
                             iRunCol = iMaxParam
-                            Dim SheetProScriptD As Object = gWorkBook.Worksheets("ProScript DATA")
                             ' cParval keeps the value as read before any USAGE substitution;
                             ' it feeds only the failure message in problem_testing.
-                            cParval = Trim(SheetProScriptD.Cells(iData, iParval_col).Value)
-                            Dim SheetProScriptU As Object = gWorkBook.Worksheets("ProScript USAGE")
-                            cParval_col = Trim(SheetProScriptU.Cells(1, iParval_col).Value)
+                            cParval = Trim(gWorkBook.Worksheets("ProScript DATA").Cells(iData, iParval_col).Value)
+                            cParval_col = Trim(gWorkBook.Worksheets("ProScript USAGE").Cells(1, iParval_col).Value)
 
                             ' Rows 1 and 2 of the USAGE sheet under this column hold a column
                             ' and a row. When they are set, the USAGE value at that place
@@ -295,14 +278,11 @@ Partial Friend Class frmRecord
                             If cParval_col <> "" Then
                                 If IsNumeric6(cParval_col) Then
                                     iParval_loc = CShort(cParval_col)
-                                    Dim SheetProScriptU2 As Object = gWorkBook.Worksheets("ProScript USAGE")
-                                    cParval_row = Trim(SheetProScriptU2.Cells(2, iParval_col).Value)
+                                    cParval_row = Trim(gWorkBook.Worksheets("ProScript USAGE").Cells(2, iParval_col).Value)
                                     If IsNumeric6(cParval_row) Then
                                         iParval_row = CShort(cParval_row)
-                                        Dim cParvalUsage As Object = gWorkBook.Worksheets("ProScript USAGE")
-                                        cParval_loc = Trim(cParvalUsage.Cells(iParval_row, iParval_loc).Value)
-                                        Dim SheetProScriptD2 As Object = gWorkBook.Worksheets("ProScript DATA")
-                                        SheetProScriptD2.Cells(iData, iParval_col).Value = cParval_loc
+                                        cParval_loc = Trim(gWorkBook.Worksheets("ProScript USAGE").Cells(iParval_row, iParval_loc).Value)
+                                        gWorkBook.Worksheets("ProScript DATA").Cells(iData, iParval_col).Value = cParval_loc
                                     Else
                                         'I need a decent error messge here
                                         Call UniMsg("A problem has occurred from use of the data wizard." & vbCrLf & "Error W1b: non-numeric parameter index." & vbCrLf & "Please try re-recording and re-using the wizard." & vbCrLf & "Also, please report incident to support and send a copy of your spreadsheet.")
@@ -322,14 +302,13 @@ Partial Friend Class frmRecord
                             cExtra = Strings.Left(cMsg, iChar - 1)
                             If Strings.Right(cExtra, 2) <> "|¬" Then cExtra = cExtra & "|¬"
                             cExtra = Replace(cExtra, "|¬", """")
-                            Dim SheetProScriptD3 As Object = gWorkBook.Worksheets("ProScript DATA")
                             ' The cell is read again after the substitution above, so the
                             ' statement uses the substituted value.
-                            [cstr] = SheetProScriptD3.Cells(iData, iParval_col).Value
+                            cDataValue = gWorkBook.Worksheets("ProScript DATA").Cells(iData, iParval_col).Value
                             ' Quotes inside the data are doubled so the value stays a single
                             ' VBScript string literal.
-                            [cstr] = Replace([cstr], """", """""")
-                            cExtra = cExtra & [cstr]
+                            cDataValue = Replace(cDataValue, """", """""")
+                            cExtra = cExtra & cDataValue
                             cExtra = cExtra & """"
                             ' A DO_LOGON line takes the data value as the connection path and
                             ' opens it here. The statement actually run binds the script's
@@ -338,8 +317,7 @@ Partial Friend Class frmRecord
                             If (Strings.Left(Trim(cExtra), 10) = "DO_LOGON =") = True Then
                                 On Error GoTo problem_already_logged_on
                                 iLoggedIn = True
-                                Dim SheetProScriptD4 As Object = gWorkBook.Worksheets("ProScript DATA")
-                                cPath = SheetProScriptD4.Cells(iData, iParval_col).Value
+                                cPath = gWorkBook.Worksheets("ProScript DATA").Cells(iData, iParval_col).Value
 
                                 connection = gApplication.OpenConnection(cPath, True)
                                 gSession = connection.Children.Item(0)
@@ -393,13 +371,9 @@ Partial Friend Class frmRecord
                 End If
 not_a_command:
                 my_debug("QCRR 13")
-                Dim SheetProScriptS3 As Object = gWorkBook.Worksheets("ProScript SCRIPT")
-
-                cScript_Line = SheetProScriptS3.Cells(iStep, 1).Value
+                cScript_Line = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 1).Value
                 iStep = iStep + 1
-                Dim SheetProScriptS4 As Object = gWorkBook.Worksheets("ProScript SCRIPT")
-
-                cMsg = SheetProScriptS4.Cells(iStep, 1).Value
+                cMsg = gWorkBook.Worksheets("ProScript SCRIPT").Cells(iStep, 1).Value
 
                 ' Errors while highlighting are ignored so they do not fail the row.
                 On Error Resume Next
@@ -407,15 +381,15 @@ not_a_command:
                     'a modification point
                     iChar = InStr(1, cScript_Line, "findById(")
                     If iChar > 0 Then
-                        closeBracket = InStr(1, cScript_Line, "(")
-                        openBracket = InStr(1, cScript_Line, ")")
-                        If closeBracket = 0 Or openBracket = 0 Then Exit Sub
+                        openBracket = InStr(1, cScript_Line, "(")
+                        closeBracket = InStr(1, cScript_Line, ")")
+                        If openBracket = 0 Or closeBracket = 0 Then Exit Sub
 
                         ' The first "(" and the first ")" in the line bound the control id.
                         ' Starting two past the "(" and taking three fewer characters drops
                         ' the quote on each side. For session.findById("abc").press the "(" is
                         ' at 17 and the ")" at 23, so Mid(line, 19, 3) gives abc.
-                        cID = Mid(cScript_Line, closeBracket + 2, openBracket - closeBracket - 3)
+                        cID = Mid(cScript_Line, openBracket + 2, closeBracket - openBracket - 3)
                         obj = gSession.FindById(cID)
                         If obj.Type <> "GuiMainWindow" Then
                             If InStr(1, cScript_Line, ".setFocus") > 0 Or InStr(1, cScript_Line, ".caretPosition") > 0 _
@@ -429,19 +403,19 @@ not_a_command:
                                     If obj.SubType = "GridView" Then
                                         If InStr(1, cScript_Line, ".modifyCell") > 0 Then
                                             iChar = InStr(1, cScript_Line, ".modifyCell")
-                                            closeBracket = InStr(iChar, cScript_Line, ",")
+                                            openBracket = InStr(iChar, cScript_Line, ",")
                                             ' Skips ".modifyCell " (eleven characters plus the
                                             ' space) and takes the row number up to the first
                                             ' comma.
-                                            cTemp1 = Trim(Mid(cScript_Line, iChar + 12, closeBracket - iChar - 12))
+                                            cTemp1 = Trim(Mid(cScript_Line, iChar + 12, openBracket - iChar - 12))
 
-                                            iChar = closeBracket + 1
-                                            closeBracket = InStr(iChar, cScript_Line, ",")
+                                            iChar = openBracket + 1
+                                            openBracket = InStr(iChar, cScript_Line, ",")
                                             ' Drops the quote after the first comma and the
                                             ' quote before the next comma. For .modifyCell
                                             ' 0,"MATNR","X" the row is 0 and the column MATNR,
                                             ' so the entry becomes Cell(0,MATNR).
-                                            cTemp2 = Trim(Mid(cScript_Line, iChar + 1, closeBracket - iChar - 2))
+                                            cTemp2 = Trim(Mid(cScript_Line, iChar + 1, openBracket - iChar - 2))
 
                                             ' sInner and sHighlight grow together and share
                                             ' indexes. Slot 0 is never filled, so the highlight
@@ -470,10 +444,10 @@ not_a_command:
                     ' dialog shows every control changed since the last pause.
                     iChar = InStr(1, cMsg, "findById(")
                     If iChar > 0 Then
-                        closeBracket = InStr(1, cMsg, "(")
-                        openBracket = InStr(1, cMsg, ")")
-                        If closeBracket = 0 Or openBracket = 0 Then GoTo nd_command
-                        cID = Mid(cMsg, closeBracket + 2, openBracket - closeBracket - 3)
+                        openBracket = InStr(1, cMsg, "(")
+                        closeBracket = InStr(1, cMsg, ")")
+                        If openBracket = 0 Or closeBracket = 0 Then GoTo nd_command
+                        cID = Mid(cMsg, openBracket + 2, closeBracket - openBracket - 3)
                         obj = gSession.FindById(cID)
                         If InStr(1, cMsg, ".setFocus") > 0 Then Call showframe(obj)
                         If InStr(1, cMsg, ".press") > 0 Or InStr(1, cMsg, ".sendVKey") > 0 Or (obj.Type = "GuiTab" And InStr(1, cMsg, ".select") > 0) Then
@@ -482,8 +456,8 @@ not_a_command:
                             ElseIf InStr(1, cMsg, ".sendVKey") > 0 Then
                                 iChar = InStr(1, cMsg, ".sendVKey")
                                 iChar = InStr(iChar, cMsg, " ")
-                                closeBracket = Len(cMsg)
-                                Dim cByKey As String = Trim(Mid(cMsg, iChar + 1, closeBracket - iChar))
+                                openBracket = Len(cMsg)
+                                Dim cByKey As String = Trim(Mid(cMsg, iChar + 1, openBracket - iChar))
                                 cByKey = cID & "/tbar[0]/btn[" & cByKey & "]"
                                 Dim objKey As GuiComponent = gSession.FindById(cByKey, False)
                                 If objKey Is Nothing Then
@@ -567,14 +541,12 @@ write_countA:
             my_debug("QCRR 30")
             iData = iData + 1
 
-            Dim SheetProScriptD5 As Object = gWorkBook.Worksheets("ProScript DATA")
-            cMsg = Strings.Left(SheetProScriptD5.Cells(iData, 1).Value, 2)
+            cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
             ' Rows whose first cell starts with "!*" are comment rows and never run.
             Do While cMsg = "!*"
                 iData = iData + 1
 
-                Dim SheetProScriptD7 As Object = gWorkBook.Worksheets("ProScript DATA")
-                cMsg = Strings.Left(SheetProScriptD7.Cells(iData, 1).Value, 2)
+                cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
             Loop
 
             cCommand = FirstCellData(iData, iColOffset, iMax)
@@ -684,12 +656,10 @@ skip_to_next_script_line:
         ' own loop afterwards.
         iData = iData + 1
 
-        Dim SheetProScriptD6 As Object = gWorkBook.Worksheets("ProScript DATA")
-        cMsg = Strings.Left(SheetProScriptD6.Cells(iData, 1).Value, 2)
+        cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
         Do While cMsg = "!*"
             iData = iData + 1
-            Dim SheetProScriptD6a As Object = gWorkBook.Worksheets("ProScript DATA")
-            cMsg = Strings.Left(SheetProScriptD6a.Cells(iData, 1).Value, 2)
+            cMsg = Strings.Left(gWorkBook.Worksheets("ProScript DATA").Cells(iData, 1).Value, 2)
         Loop
 
         If iLoggedIn = True Then
