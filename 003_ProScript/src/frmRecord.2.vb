@@ -55,50 +55,44 @@ Partial Friend Class frmRecord
         SheetData.Name = "ProScript DATA"
         SheetData.Activate()
 
-        Dim Tstring1 As Short
-        Dim Tstring As Short
-        Dim sMessage As String
-        Dim playMessage As String
-        Dim infoMessage As String
+        Dim iParam As Short
+        Dim sParamName As String
+        Dim sTcode As String
 
-        Tstring1 = 0
-        ' Tstring1 rises in step with Tstring, so both index the same element.
-        For Tstring = 0 To UBound6((sParams)) - 1
+        For iParam = 0 To UBound6(sParams) - 1
 
-            If Tstring1 = 0 Then
-                SheetData.Cells(1, Tstring1 + 1) = sTcodes(Tstring1)
+            If iParam = 0 Then
+                SheetData.Cells(1, iParam + 1) = sTcodes(iParam)
 
             Else
 
                 ' A transaction code is written only where it differs from the previous column, so
                 ' for codes A,A,B row 1 reads A,(blank),B and the blanks mark columns to group.
-                If sTcodes(Tstring1) <> sTcodes(Tstring1 - 1) Then
+                If sTcodes(iParam) <> sTcodes(iParam - 1) Then
 
-                    SheetData.Cells(1, Tstring1 + 1) = sTcodes(Tstring1)
+                    SheetData.Cells(1, iParam + 1) = sTcodes(iParam)
                 End If
             End If
 
             ' The column is set to text before the value is written so Excel keeps values such as
             ' leading zeros or numeric-looking codes as typed.
-            SheetData.Cells(2, Tstring1 + 1).EntireColumn.NumberFormat = "@"
-            SheetData.Cells(2, Tstring1 + 1).Value = sParams(Tstring1)
-            SheetData.Cells(3, Tstring1 + 1).Value = sValues(Tstring1)
-            If sParams(Tstring1) = cStatus Then
+            SheetData.Cells(2, iParam + 1).EntireColumn.NumberFormat = "@"
+            SheetData.Cells(2, iParam + 1).Value = sParams(iParam)
+            SheetData.Cells(3, iParam + 1).Value = sValues(iParam)
+            If sParams(iParam) = cStatus Then
 
-                SheetData.Cells(2, Tstring1 + 1).EntireColumn.Font.ColorIndex = 54
+                SheetData.Cells(2, iParam + 1).EntireColumn.Font.ColorIndex = 54
 
 
-            ElseIf sParams(Tstring1) = cExpected Then
+            ElseIf sParams(iParam) = cExpected Then
 
-                SheetData.Cells(2, Tstring1 + 1).EntireColumn.Font.Color = RGB(0, 78, 152)
+                SheetData.Cells(2, iParam + 1).EntireColumn.Font.Color = RGB(0, 78, 152)
 
-            ElseIf sParams(Tstring1) = cActual Then
+            ElseIf sParams(iParam) = cActual Then
 
-                SheetData.Cells(2, Tstring1 + 1).EntireColumn.Font.Color = RGB(128, 128, 128)
+                SheetData.Cells(2, iParam + 1).EntireColumn.Font.Color = RGB(128, 128, 128)
 
             End If
-
-            Tstring1 += 1
         Next
 
         SheetData.Cells(1, 1).Value = "!* " & SheetData.Cells(1, 1).Value
@@ -110,18 +104,17 @@ Partial Friend Class frmRecord
         SheetData.Cells(3, 1).Select()
 
 
-        ' Work out what the playMessage is on and create its outline
-        Dim looper As Integer
+        ' Work out which columns each transaction code covers and create its outline
+        Dim col As Integer
         Dim firstcol As Integer
         Dim lastcol As Integer
-        Dim message As String
+        Dim startLetter As String
         Dim endLetter As String
         Dim colRange As String
 
-        message = ""
-        sMessage = ""
-        playMessage = ""
-        infoMessage = ""
+        startLetter = ""
+        sParamName = ""
+        sTcode = ""
         endLetter = ""
         colRange = ""
         On Error Resume Next
@@ -139,35 +132,33 @@ Partial Friend Class frmRecord
         End With
 
 
-        looper = 2
+        col = 2
         firstcol = 0
         lastcol = 0
 
         ' Scanning starts at column 2 and stops at the first empty parameter name in row 2, so
         ' columns after such a gap are never grouped.
-        sMessage = Trim$(SheetData.Cells(2, looper).Value)
+        sParamName = Trim$(SheetData.Cells(2, col).Value)
 
-        infoMessage = Trim$(SheetData.Cells(1, 1).Value)
-
-        Do While sMessage <> ""
-            playMessage = Trim$(SheetData.Cells(1, looper).Value)
+        Do While sParamName <> ""
+            sTcode = Trim$(SheetData.Cells(1, col).Value)
 
             ' A blank header extends the current run; a non-blank header closes it. For headers
             ' A,(blank),(blank),B,(blank), columns B:C are grouped here and E:E after the loop.
-            If playMessage = "" Then
+            If sTcode = "" Then
                 'start of the outline
                 If firstcol = 0 Then
-                    firstcol = looper
-                    lastcol = looper
+                    firstcol = col
+                    lastcol = col
                 Else
-                    lastcol = looper
+                    lastcol = col
                 End If
             Else
 
                 If firstcol <> 0 And lastcol >= firstcol Then
-                    message = ColLetter(firstcol)
+                    startLetter = ColLetter(firstcol)
                     endLetter = ColLetter(lastcol)
-                    colRange = message & ":" & endLetter
+                    colRange = startLetter & ":" & endLetter
                     ' Group acts on the current selection, so the range is selected first; the
                     ' cursor is put back on row 3 afterwards.
                     SheetData.Columns(colRange).Select()
@@ -179,15 +170,15 @@ Partial Friend Class frmRecord
                 lastcol = 0
             End If
 
-            looper += 1
-            sMessage = Trim$(SheetData.Cells(2, looper).Value)
+            col += 1
+            sParamName = Trim$(SheetData.Cells(2, col).Value)
 
         Loop
         ' The last run has no following transaction code to close it, so it is grouped here.
         If firstcol <> 0 And lastcol >= firstcol Then
-            message = ColLetter(firstcol)
+            startLetter = ColLetter(firstcol)
             endLetter = ColLetter(lastcol)
-            colRange = message & ":" & endLetter
+            colRange = startLetter & ":" & endLetter
             SheetData.Columns(colRange).Select()
             SheetData.Application.Selection.Columns.Group()
         End If
