@@ -16,7 +16,7 @@ Partial Friend Class frmRecord
         Dim intPos1 As Integer
         Dim intPos2 As Integer
         Dim strMyLine As String
-        Dim bagain As Boolean
+        Dim bUnquoted As Boolean
         Dim strTable As String
         Dim strField As String
         Dim strValue As String
@@ -40,7 +40,7 @@ Partial Friend Class frmRecord
         ' Reading stops at the first row whose column 1 is blank or whitespace.
         Do While Trim$(strLine) <> ""
             intPos1 = 0
-            bagain = False
+            bUnquoted = False
             ' A status row yields three parameters in a fixed order: the status itself, then
             ' actual, then expected. Later numbering depends on this order.
             If Trim$(strLine) = cStatus Then
@@ -149,7 +149,7 @@ Partial Friend Class frmRecord
                                 intPos1 = intPos1 + 4
                                 ' Checkbox values are unquoted, so a different slice is used
                                 ' below.
-                                bagain = True
+                                bUnquoted = True
                             End If
                         Else
                             If InStr(1, strLine, ".key =") > 0 Then
@@ -188,7 +188,7 @@ Partial Friend Class frmRecord
                     sTcodes(intProScriptRow - 1) = gWorkBook.Worksheets("ProScript SCRIPT").Cells(intScriptRow, 9).Value
                     ' The value is measured from the first "=" in the line.
                     intPos1 = InStr(1, strLine, "=")
-                    If bagain = False Then
+                    If bUnquoted = False Then
                         ' For x.text = "abc", "=" is at 8 and Len is 14, so Mid(s, 11, 3) gives
                         ' abc without the quotes.
                         sValues(intProScriptRow - 1) = VB.Mid(strLine, intPos1 + 3, Len6(strLine) - intPos1 - 3)

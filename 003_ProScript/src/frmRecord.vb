@@ -55,7 +55,7 @@ Partial Friend Class frmRecord
     ''' column 9, and a readable field label in column 3 when one can be found.
     ''' </summary>
     Private Sub Script_AddLine(ByRef line As String)
-        Dim xSession As String
+        Dim xTcode As String
         Dim xField As String
         Dim xFieldType As String
 
@@ -65,7 +65,7 @@ Partial Friend Class frmRecord
         Dim xItem As String
 
 
-        xSession = ""
+        xTcode = ""
         xField = ""
         xFieldType = ""
 
@@ -77,8 +77,8 @@ Partial Friend Class frmRecord
         gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 1).Value = line
 
         'Add tcode
-        xSession = SapSession.Info.Transaction
-        gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 9).Value = xSession
+        xTcode = SapSession.Info.Transaction
+        gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 9).Value = xTcode
 
 
         xFieldType = ""
