@@ -223,7 +223,7 @@ Partial Friend Class frmRecord
         If bRunning Then
             ' Only a value of exactly 1 (checked) enables sleeping; further down, any non-zero
             ' value counts as on.
-            gSleepEnabled = chkAutoGrab.Value = 1
+            gSleepEnabled = chkAutoGrab.Value = VBRUN.CheckBoxConstants.vbChecked
             If gSleepEnabled Then
                 spinSecs.Enabled = True
             Else
@@ -242,7 +242,7 @@ Partial Friend Class frmRecord
                 picGrab.Enabled = True
                 picGrab.Picture = picGrabE.Picture
             End If
-            MakeTopMost((hWnd))
+            MakeTopMost(hWnd)
         End If
 
     End Sub
@@ -282,7 +282,7 @@ Partial Friend Class frmRecord
                 picPlay.Enabled = False
                 picPlay.Picture = picPlayD.Picture
 
-                UniMsg(LoadString((551)) & " """ & cmbSess.Text & """ " & LoadString(552) & vbCrLf & LoadString(553), MsgBoxStyle.OkOnly, cProduct, "", 0)
+                UniMsg(LoadString(551) & " """ & cmbSess.Text & """ " & LoadString(552) & vbCrLf & LoadString(553), MsgBoxStyle.OkOnly, cProduct, "", 0)
                 DoMsg(LoadString(558))
 
             Else
@@ -391,7 +391,7 @@ Partial Friend Class frmRecord
 
                 End If
 
-                cmbSys.AddItem((saTemp1(1)))
+                cmbSys.AddItem(saTemp1(1))
 
             Next
 

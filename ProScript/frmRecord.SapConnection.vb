@@ -107,7 +107,7 @@ myError3:
 					sString = gSession.Info.SystemName & " (" & gSession.Info.SessionNumber & ") (" & gSession.Info.Client & ")"
 					ReDim Preserve gSessArray(UBound6(gSessArray) + 1)
 					gSessArray(i) = gSession.Id
-					cmbSess.AddItem((sString))
+					cmbSess.AddItem(sString)
 					i = i + 1
 				Next gSession
 				
@@ -116,8 +116,8 @@ myError3:
 				' A server-disabled connection still takes a slot, holding "0" instead of a
 				' session id, so the array stays aligned with the combo items.
 				ReDim Preserve gSessArray(UBound6(gSessArray) + 1)
-				gSessArray(i) = CStr(0)
-				cmbSess.AddItem((gConnection.Description))
+				gSessArray(i) = "0"
+				cmbSess.AddItem(gConnection.Description)
 				i = i + 1
 				
 			End If
@@ -186,14 +186,14 @@ myError:
 					sString = gSess.Info.SystemName & " (" & gSess.Info.SessionNumber & ") (" & gSess.Info.Client & ")"
 					ReDim Preserve gSessArray(UBound6(gSessArray) + 1)
 					gSessArray(i) = gSess.Id
-					cmbSess.AddItem((sString))
+					cmbSess.AddItem(sString)
 					i = i + 1
 				Next gSess
 				
 			Else
 				ReDim Preserve gSessArray(UBound6(gSessArray) + 1)
-				gSessArray(i) = CStr(0)
-				cmbSess.AddItem((gConnection.Description))
+				gSessArray(i) = "0"
+				cmbSess.AddItem(gConnection.Description)
 				i = i + 1
 			End If
 			

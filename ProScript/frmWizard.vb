@@ -527,7 +527,7 @@ errorhandler:
             gWorkBook.Worksheets(cSheetScript).Visible = Excel.XlSheetVisibility.xlSheetVisible
             gWorkBook.Worksheets(cSheetUsage).Visible = Excel.XlSheetVisibility.xlSheetVisible
         End If
-        If rsList.State = 1 Then
+        If rsList.State = ADODB.ObjectStateEnum.adStateOpen Then
             rsList.Close()
         End If
         Call rsList.Delete()

@@ -108,7 +108,7 @@ Module modGeneral
     ''' </summary>
     Public Function LoadString(ByRef i As Short) As String
 
-        LoadString = LoadResString6(CShort(i + gLangOffset))
+        LoadString = LoadResString6(i + gLangOffset)
 
     End Function
 
@@ -223,7 +223,7 @@ Module modGeneral
         Dim answer As MsgBoxResult
 
         If gWorkBook.ReadOnly Then
-            answer = UniMsg((LoadString(641)), MsgBoxStyle.OkCancel, (LoadString(642)), "", 0)
+            answer = UniMsg(LoadString(641), MsgBoxStyle.OkCancel, LoadString(642), "", 0)
             If answer <> MsgBoxResult.Ok Then
                 GoTo L2
             End If
@@ -246,7 +246,7 @@ Module modGeneral
         Exit Sub
 
 L0:
-        UniMsg((LoadString(500)), MsgBoxStyle.OkOnly, (LoadString(501)), "", 0)
+        UniMsg(LoadString(500), MsgBoxStyle.OkOnly, LoadString(501), "", 0)
         GoTo L2
 
 L2:
@@ -284,11 +284,11 @@ L2:
 
         Exit Sub
 L0:
-        UniMsg((LoadString(502)), MsgBoxStyle.OkOnly, (LoadString(503)), "", 0)
+        UniMsg(LoadString(502), MsgBoxStyle.OkOnly, LoadString(503), "", 0)
         Exit Sub
 
 L1:
-        UniMsg((LoadString(500)), MsgBoxStyle.OkOnly, (LoadString(501)), "", 0)
+        UniMsg(LoadString(500), MsgBoxStyle.OkOnly, LoadString(501), "", 0)
         GoTo L3
 L2:
         If Err.Description <> "" Then
@@ -364,11 +364,11 @@ L0:
 
 L0:
 
-        UniMsg((LoadString(502)), MsgBoxStyle.OkOnly, (LoadString(503)), "", 0)
+        UniMsg(LoadString(502), MsgBoxStyle.OkOnly, LoadString(503), "", 0)
         Exit Sub
 
 L1:
-        UniMsg((LoadString(500)), MsgBoxStyle.OkOnly, (LoadString(501)), "", 0)
+        UniMsg(LoadString(500), MsgBoxStyle.OkOnly, LoadString(501), "", 0)
         GoTo L3
 L2:
         If Err.Description <> "" Then
@@ -390,7 +390,7 @@ L3:
         Dim answer As MsgBoxResult
 
         If gWorkBook.ReadOnly Then
-            answer = UniMsg((LoadString(641)), MsgBoxStyle.OkCancel, (LoadString(642)), "", 0)
+            answer = UniMsg(LoadString(641), MsgBoxStyle.OkCancel, LoadString(642), "", 0)
             If answer <> MsgBoxResult.Ok Then
                 GoTo L3
             End If
@@ -420,7 +420,7 @@ L3:
 
 L0:
 
-        UniMsg((LoadString(502)), MsgBoxStyle.OkOnly, (LoadString(503)), "", 0)
+        UniMsg(LoadString(502), MsgBoxStyle.OkOnly, LoadString(503), "", 0)
         On Error Resume Next
         ' Status "NoScript" tells a reader of the Results key that the workbook had no script
         ' sheet.
@@ -429,7 +429,7 @@ L0:
         Exit Sub
 
 L1:
-        UniMsg((LoadString(500)), MsgBoxStyle.OkOnly, (LoadString(501)), "", 0)
+        UniMsg(LoadString(500), MsgBoxStyle.OkOnly, LoadString(501), "", 0)
         GoTo L3
 L3:
         Err.Clear()
@@ -468,7 +468,7 @@ L3:
 
 L0:
         On Error Resume Next
-        UniMsg((LoadString(621)), MsgBoxStyle.OkOnly, cProduct, "", 0)
+        UniMsg(LoadString(621), MsgBoxStyle.OkOnly, cProduct, "", 0)
         loApp = Nothing
     End Sub
     ''' <summary>
