@@ -58,9 +58,7 @@ Public Class VB6TextStream
         Get
             ' Peek returns -1 at end of stream, so this is False there. Only a carriage return
             ' (13) counts as an end of line; a bare line feed does not.
-            Dim newLine As Integer = m_StreamReader.Peek
-
-            Return newLine = 13
+            Return m_StreamReader.Peek = 13
         End Get
     End Property
 
@@ -82,7 +80,7 @@ Public Class VB6TextStream
             Dim lines() As String = Regex.Split(m_Buffer.ToString, System.Environment.NewLine)
             Dim lastLine As String = lines(lines.Length - 1)
 
-            Return lastLine.Trim((Char.ConvertFromUtf32(10) & Char.ConvertFromUtf32(10)).ToCharArray).Length + 1
+            Return lastLine.Trim(ControlChars.Lf).Length + 1
         End Get
     End Property
 

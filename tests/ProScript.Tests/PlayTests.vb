@@ -1,6 +1,6 @@
 Public Class PlayTests
 
-    Private Const Green As Integer = 65280, Red As Integer = 255
+    Private Const Green As Integer = DorteTia.VB6Library.VBRUN.ColorConstants.vbGreen, Red As Integer = DorteTia.VB6Library.VBRUN.ColorConstants.vbRed
 
     ''' <summary>Records one order, then types more data rows under it as the user does.</summary>
     Public Shared Function RecordedDesk(ByVal ini() As String, ParamArray rows()() As String) As Desk
@@ -113,7 +113,7 @@ Public Class PlayTests
                 Dim desk = RecordedDesk({})
                 Dim started = Date.Now
                 Play(desk, Sub(rec)
-                               CObj(Field(rec, "chkAutoGrab")).Value = 1
+                               Field(rec, "chkAutoGrab").Value = DorteTia.VB6Library.VBRUN.CheckBoxConstants.vbChecked
                                CType(Field(rec, "spinSecs"), TextBox).Text = "2"
                            End Sub)
                 Assert.True((Date.Now - started).TotalSeconds >= 2)

@@ -46,7 +46,7 @@ Public Class RecordTests
         Dim sys = CType(Field(rec, "cmbSys"), ComboBox)
         Choose(sys, Function(i) i = "DEV Development")
         Assert.Equal({"DEV Development", "QAS Quality"}, sys.Items.Cast(Of Object).Select(Function(i) CStr(i)))
-        CObj(Field(rec, "chkAutoGrab")).Value = If(autoGrab, 1, 0)
+        Field(rec, "chkAutoGrab").Value = If(autoGrab, DorteTia.VB6Library.VBRUN.CheckBoxConstants.vbChecked, DorteTia.VB6Library.VBRUN.CheckBoxConstants.vbUnchecked)
         Later(Sub()
                   SapField("okcd").Text = "/nVA01"
                   PressEnter()
@@ -142,7 +142,7 @@ Public Class RecordTests
                 Dim rec = OpenRecorder(desk, "Record")
                 Dim sess = CType(Field(rec, "cmbSess"), ComboBox)
                 Choose(sess, Function(i) i.StartsWith("QAS"))
-                Dim session = CreateObject("SAPGUI").GetScriptingEngine.FindById(CObj(Field(rec, "gSessArray"))(CObj(sess).ListIndex + 1))
+                Dim session = CreateObject("SAPGUI").GetScriptingEngine.FindById(Field(rec, "gSessArray")(CObj(sess).ListIndex + 1))
                 Later(Sub()
                           SapField(session, "ctxtKUNNR").Text = "4711"
                           SapField(session, "txtBSTKD").Text = "PO-7"

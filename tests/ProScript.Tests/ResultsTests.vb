@@ -2,7 +2,7 @@ Public Class ResultsTests
 
     ''' <summary>The desk's results pane, as its task-pane manager made it.</summary>
     Private Shared Function Pane(ByVal desk As Desk) As Form
-        Return CObj(Field(desk.Addin, "AdxExcelTaskPanesCollectionItem1")).TaskPaneInstance
+        Return Field(desk.Addin, "AdxExcelTaskPanesCollectionItem1").TaskPaneInstance
     End Function
 
     <Fact>

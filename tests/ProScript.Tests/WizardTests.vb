@@ -71,7 +71,7 @@ Public Class WizardTests
                 Assert.Matches("^Standard Order \d+ has been saved \(sold-to party 4711, PO PO-1, 1 items\)$", Lists(1))
                 Assert.Matches("^Standard Order,\d+,4711,PO-1,1$", Lists(2))
                 Assert.Equal("10,2,6,2," & Orange, Link(desk))
-                Assert.True(CObj(Field(desk.Sheet("ProScript SCRIPT"), "Ws")).IsProtected AndAlso CObj(Field(desk.Sheet("ProScript USAGE"), "Ws")).IsProtected)
+                Assert.True(Field(desk.Sheet("ProScript SCRIPT"), "Ws").IsProtected AndAlso Field(desk.Sheet("ProScript USAGE"), "Ws").IsProtected)
             End Sub)
     End Sub
 
