@@ -445,9 +445,9 @@ Partial Friend Class frmRecord
         gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 1).Value = cStatus
         gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 4).Value = Trim$(sDescription)
 
-        For looper As Short = 0 To 7
-            sMessage = SapSession.FindById("wnd[0]/sbar").MessageParameter(looper)
-            gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 10 + looper).Value = Trim$(sMessage)
+        For iPar As Short = 0 To 7
+            sMessage = SapSession.FindById("wnd[0]/sbar").MessageParameter(iPar)
+            gWorkBook.Worksheets("ProScript SCRIPT").Cells(gScriptRow, 10 + iPar).Value = Trim$(sMessage)
         Next
 
         sDescription = Trim$(SapSession.FindById("wnd[0]/sbar").MessageId) & Trim$(SapSession.FindById("wnd[0]/sbar").MessageNumber)

@@ -236,11 +236,11 @@ LFF_Exit:
         Dim wksheet As Excel.Worksheet
         Dim usage As Excel.Worksheet
         Dim temp As String
-        Dim sExcel As String
+        Dim sPrompt As String
         Dim xVal As String
 
         temp = ""
-        sExcel = ""
+        sPrompt = ""
         xVal = ""
 
         QC_init_sheets = False
@@ -257,11 +257,11 @@ LFF_Exit:
         'Check whether the script sheet exists.  If so, notify user and ask to overwrite...yes/no
         temp = gWorkBook.Worksheets("ProScript SCRIPT").Cells(1, 1).Value
 
-        sExcel = LoadString(529) & vbCrLf '"ProScript SCRIPT" sheet has data in it." & vbCrLf
-        sExcel = sExcel & LoadString(530) & vbCrLf 'This will overwrite the existing data and may lead to unexpected results in repeatables.
-        sExcel = sExcel & vbCrLf & LoadString(531)  'Do you wish to continue?"
+        sPrompt = LoadString(529) & vbCrLf '"ProScript SCRIPT" sheet has data in it." & vbCrLf
+        sPrompt = sPrompt & LoadString(530) & vbCrLf 'This will overwrite the existing data and may lead to unexpected results in repeatables.
+        sPrompt = sPrompt & vbCrLf & LoadString(531)  'Do you wish to continue?"
 
-        xVal = UniMsg(sExcel, MsgBoxStyle.YesNo, cProduct)
+        xVal = UniMsg(sPrompt, MsgBoxStyle.YesNo, cProduct)
 
         If xVal = vbYes Then
 
